@@ -1,0 +1,93 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.IO.MemoryMappedFiles;
+
+namespace ExternalProcessDriver
+{
+    /// <summary>
+    /// Runs the external executable and waits for it; disposing kills every process with the same
+    /// name.
+    /// </summary>
+    internal class GeoProcessHandler: IDisposable
+    {
+        private readonly string _filename;
+
+        /// <summary>
+        /// Initializes a new instance of the <see cref="GeoProcessHandler" /> class.
+        /// </summary>
+        /// <param name="filename">The filename.</param>
+        internal GeoProcessHandler(string filename)
+        {
+            if (string.IsNullOrWhiteSpace(filename))
+                throw new ArgumentException("'filename' cannot be null or whitespace.", nameof(filename));
+            _filename = filename;
+
+        }
+
+        /// <summary>
+        /// Performs application-defined tasks associated with freeing, releasing, or resetting unmanaged resources.
+        /// </summary>
+        public void Dispose()
+        {
+            //Kill all other running instances of this driver
+            var processName = Path.GetFileNameWithoutExtension(_filename);
+            foreach (var p in Process.GetProcessesByName(processName))
+            {
+                p.Kill();
+            }
+        }
+
+        /// <summary>
+        /// Executes the defined external driver by using the MemoryMappedFilename 
+        /// </summary>
+        internal bool ExecuteUsingMMFile(string inputMMFilename)
+        {
+            if(inputMMFilename == null) return false;
+
+            // Kills any earlier instances before starting, so only one copy runs at a time.
+            Dispose();
+            using (var process = CreateProcess(inputMMFilename))
+            {
+                process.Start();
+                // Waits with no timeout; a hung external process blocks the caller forever. Exit
+                // code is ignored.
+                process.WaitForExit();
+                return true;
+            }
+        }
+
+        /// <summary>
+        /// Creates the process.
+        /// </summary>
+        /// <param name="arguments">The arguments.</param>
+        private Process CreateProcess(string arguments = "") => new Process
+        {
+            StartInfo = new ProcessStartInfo
+            {
+                FileName = this._filename,
+                UseShellExecute = true,
+                WindowStyle = ProcessWindowStyle.Hidden,
+                Arguments = arguments,
+                WorkingDirectory = Path.GetDirectoryName(_filename)
+            }
+        };
+
+        /// <summary>
+        /// Reads the errors.
+        /// </summary>
+        /// <param name="p">The p.</param>
+        private string ReadErrors(Process p)
+        {
+            string error = "";
+            // StandardError is only available when redirected, which CreateProcess does not set
+            // up.
+            using (StreamReader reader = p.StandardError)
+            {
+                error = reader.ReadToEnd();
+            }
+
+            return error;
+        }
+    }
+}

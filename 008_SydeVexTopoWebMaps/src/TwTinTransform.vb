@@ -1,0 +1,3 @@
+Public Class TwTinTransform
+
+End Class
