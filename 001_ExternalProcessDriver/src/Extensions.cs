@@ -1,13 +1,12 @@
 using System.Collections.Generic;
 using System.Linq;
-using GeoAPI.Geometries;
 using NetTopologySuite.Geometries;
 
 namespace ExternalProcessDriver
 {
     public static class Extensions
     {
-        public static Coordinate ToCoordinate(this MockCoordinate mc) => new Coordinate(mc.X, mc.Y, mc.Z);
+        public static Coordinate ToCoordinate(this MockCoordinate mc) => new CoordinateZ(mc.X, mc.Y, mc.Z);
 
         public static MockCoordinate ToMockCoordinate(this Coordinate c) => new MockCoordinate(c.X, c.Y, c.Z);
 

@@ -138,7 +138,7 @@ namespace ExternalProcessDriver
                 // characters.
                 if (b != 0) bytes.Add(b);
                 i++;
-            } while (b != 0 && i <= accessor.Capacity);
+            } while (b != 0 && i < accessor.Capacity);
 
             string data = _encoding.GetString(bytes.ToArray());
             return data;

@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 using System.Web.Script.Serialization;
-using GeoAPI.Geometries;
+using NetTopologySuite.Geometries;
 
 namespace ExternalProcessDriver
 { 
