@@ -11,7 +11,8 @@ wrap=""
 if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then wrap="xvfb-run -a"; fi
 out=$(mktemp -d)
 status=0
-for dll in tests/*/bin/Debug/*.Tests.dll; do
+for dir in $(grep -o 'tests/[^/"]*/' SydeVexTopoWebMaps.slnx); do
+  dll=$(ls "$dir"bin/Debug/*.Tests.dll)
   name=$(basename "$dll" .dll)
   echo "== $name"
   $wrap mono "$runner" "$dll" -nologo -noshadow -xml "$out/$name.xml" || status=1

@@ -10,7 +10,7 @@ Imports ProjNet
 Imports Newtonsoft.Json
 
 Public MustInherit Class MathTransformBase
-    Inherits CoordinateSystems.Transformations.MathTransform
+    Inherits ProjNetShim.MathTransformShim
 
     Protected Property sourceCS As ICoordinateSystem
     Protected Property destCS As ICoordinateSystem
@@ -264,7 +264,7 @@ Public Class FillaXartou
                 For Each n In _NamedHattList
                     ' The transform runs on a clone, so each sheet's Polygon keeps its grid
                     ' coordinates. BesselPolygon holds the same outline in Bessel.
-                    n.BesselPolygon = CType(GeometryTransform.TransformGeometry(GeometryFactory.Default, CType(n.Polygon.Clone(), IGeometry), trns.MathTransform), IPolygon)
+                    n.BesselPolygon = CType(GeometryTransform.TransformGeometry(GeometryFactory.Default, CType(n.Polygon.Copy(), IGeometry), trns.MathTransform), IPolygon)
                 Next
 
             End If
@@ -293,7 +293,7 @@ Public Class FillaXartou
     End Function
     Public Shared Function GetNamedHattById(id As String) As CoordinateSystemNamedHatt
         If LastUsedFilloXartou IsNot Nothing Then
-            If LastUsedFilloXartou.Name.Equals(id) Then
+            If LastUsedFilloXartou.Id.Equals(id) Then
                 Return LastUsedFilloXartou
             End If
         End If

@@ -30,7 +30,7 @@ Public Class MathTransformCustom
     Const Y_OFFSET As Double = -3762911.963
 
     Dim _proj_source_to_greekGrid As ICoordinateTransformation
-    Private ReadOnly Property Proj_To_Greek_Grid() As GeoAPI.CoordinateSystems.Transformations.ICoordinateTransformation
+    Private ReadOnly Property Proj_To_Greek_Grid() As ICoordinateTransformation
         Get
             ' Built once from the source system and kept until Invert clears it. A source with
             ' a grid is projected from its BaseCS, so the grid must already be removed from
@@ -46,7 +46,7 @@ Public Class MathTransformCustom
         End Get
     End Property
     Dim _proj_greekGrid_to_dest As ICoordinateTransformation
-    Private ReadOnly Property Proj_From_Greek_Grid(ByVal dest As ProjNet.CoordinateSystems.CoordinateSystem) As GeoAPI.CoordinateSystems.Transformations.ICoordinateTransformation
+    Private ReadOnly Property Proj_From_Greek_Grid(ByVal dest As ProjNet.CoordinateSystems.CoordinateSystem) As ICoordinateTransformation
         Get
             ' Built for the first dest passed and reused after that, whatever dest later calls
             ' pass. One instance serves one destination, so this holds until Invert clears the
@@ -58,7 +58,7 @@ Public Class MathTransformCustom
         End Get
     End Property
     Dim _proj_source_to_dest As ICoordinateTransformation
-    Private ReadOnly Property Proj_Source_To_Dest(ByVal source As ProjNet.CoordinateSystems.CoordinateSystem, ByVal dest As ProjNet.CoordinateSystems.CoordinateSystem) As GeoAPI.CoordinateSystems.Transformations.ICoordinateTransformation
+    Private ReadOnly Property Proj_Source_To_Dest(ByVal source As ProjNet.CoordinateSystems.CoordinateSystem, ByVal dest As ProjNet.CoordinateSystems.CoordinateSystem) As ICoordinateTransformation
         Get
             ' Same rule as above: built for the first source and dest pair, then reused.
             If _proj_source_to_dest Is Nothing AndAlso TypeOf source Is ProjNet.CoordinateSystems.CoordinateSystem AndAlso TypeOf dest Is ProjNet.CoordinateSystems.CoordinateSystem Then
@@ -351,7 +351,7 @@ Public Class MathTransformCustom
         End If
         ' A new transform to the grid's own system is built on every call. The grid is read at
         ' pointGrid, while the shift is applied to the point in BaseCS.
-        Dim transform As GeoAPI.CoordinateSystems.Transformations.ICoordinateTransformation = CoordinateTransformationFactory.Create(system.BaseCS, system.gridCS)
+        Dim transform As ICoordinateTransformation = CoordinateTransformationFactory.Create(system.BaseCS, system.gridCS)
         Dim pointGrid As Double() = transform.MathTransform.Transform(point)
         ' Grid values are divided by 100 before use, so a stored 25 becomes a shift of 0.25.
         ' GetValueOrDefault turns a missing value, such as a point outside the grid, into 0,
@@ -417,7 +417,7 @@ Public Class MathTransformCustom
         If point.Length = 2 Then
             point = {point(0), point(1), 0.0}
         End If
-        Dim transform As GeoAPI.CoordinateSystems.Transformations.ICoordinateTransformation = CoordinateTransformationFactory.Create(system.BaseCS, system.gridCS)
+        Dim transform As ICoordinateTransformation = CoordinateTransformationFactory.Create(system.BaseCS, system.gridCS)
         Dim pointGrid As Double() = transform.MathTransform.Transform(point)
         Dim delta_X As Double = system.DxGrid.GetValue(pointGrid(0), pointGrid(1), InterpolationMethod.Bilinear).GetValueOrDefault / 100
         Dim delta_Y As Double = system.DyGrid.GetValue(pointGrid(0), pointGrid(1), InterpolationMethod.Bilinear).GetValueOrDefault / 100
@@ -602,11 +602,11 @@ Public Class MathTransformCustom
             Case TypeOf sourceCS Is CoordinateSystemHatt
                 Return Me.TransformFromHatt(point)
 
-            Case TypeOf sourceCS Is ProjNet.CoordinateSystems.CoordinateSystem
-                Return Me.TransformFromSystem(point)
-
             Case TypeOf sourceCS Is CoordinateSystemWithGrid
                 Return Me.TransformFromWithGrid(point)
+
+            Case TypeOf sourceCS Is ProjNet.CoordinateSystems.CoordinateSystem
+                Return Me.TransformFromSystem(point)
 
             ' Unsupported pairs give an empty array, not an exception, so callers must check
             ' the length.

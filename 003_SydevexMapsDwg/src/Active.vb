@@ -364,7 +364,7 @@ Public Module Active
     ''' <summary>
     ''' A null envelope leaves the view unchanged.
     ''' </summary>
-    Public Sub ZoomIfNotInView(ByVal env As GeoAPI.Geometries.Envelope)
+    Public Sub ZoomIfNotInView(ByVal env As NetTopologySuite.Geometries.Envelope)
         If env IsNot Nothing Then
             Dim v1 = New Point3d(env.MinX, env.MinY, 0.0)
             Dim v2 = New Point3d(env.MaxX, env.MaxY, 0.0)
@@ -392,7 +392,7 @@ Public Module Active
     ''' (100,200), yoffset 50 and point (10,60) give (110,210). The points are rewritten in place
     ''' before conversion to a polyline.
     ''' </summary>
-    Public Sub AppendAsProfile(ByVal section As GeoAPI.Geometries.ILineString, ByVal yoffset As Double, ByVal InsertionPoint As Point3d, Optional ByVal id As String = "")
+    Public Sub AppendAsProfile(ByVal section As ILineString, ByVal yoffset As Double, ByVal InsertionPoint As Point3d, Optional ByVal id As String = "")
 
         Dim geoConvert As New GeomToDwg
         Dim lastY As Double = 0.0R
@@ -405,7 +405,7 @@ Public Module Active
                 ' lastY starts at 0, so the vertical axis always reaches at least y = 0 even when
                 ' every shifted point lies below it.
                 If y > lastY Then lastY = y
-                ls.Coordinates(a).CoordinateValue = New GeoAPI.Geometries.Coordinate(x, y)
+                ls.Coordinates(a).CoordinateValue = New NetTopologySuite.Geometries.Coordinate(x, y)
             Next
 
             AppendEntity(geoConvert.GetPolyline(ls))

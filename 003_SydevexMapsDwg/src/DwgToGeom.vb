@@ -50,7 +50,7 @@ Public Class DwgToGeom
     ''' geometries that factory builds.
     ''' </summary>
     Function GetCoordinate(ByVal point3d As Point3d) As Coordinate
-        Return New Coordinate( _
+        Return New CoordinateZ( _
         PrecisionModel.MakePrecise(point3d.X), PrecisionModel.MakePrecise(point3d.Y), _
         PrecisionModel.MakePrecise(point3d.Z) _
         )
@@ -80,7 +80,7 @@ Public Class DwgToGeom
         Using cursorTrans = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
             For Each objectId As ObjectId In blockReference.AttributeCollection
                 Using obj = CType(cursorTrans.GetObject(objectId, OpenMode.ForRead), AttributeReference)
-                    attributeTable.AddAttribute(obj.Tag, CType(obj, DBText).TextString)
+                    attributeTable.Add(obj.Tag, CType(obj, DBText).TextString)
                 End Using
             Next
             cursorTrans.Commit()
@@ -94,7 +94,7 @@ Public Class DwgToGeom
         Dim attributeTable = New NetTopologySuite.Features.AttributesTable
         Dim point = Me.GeometryFactory.CreatePoint(GetCoordinate(Text.Position))
 
-        attributeTable.AddAttribute("Value", Text.TextString)
+        attributeTable.Add("Value", Text.TextString)
 
 
         Return New Feature(point, attributeTable)
@@ -104,7 +104,7 @@ Public Class DwgToGeom
         ' MText.Text is the displayed text without inline formatting codes.
         Dim point = Me.GeometryFactory.CreatePoint(GetCoordinate(Text.Location))
 
-        attributeTable.AddAttribute("Value", Text.Text)
+        attributeTable.Add("Value", Text.Text)
 
 
         Return New Feature(point, attributeTable)
@@ -370,7 +370,7 @@ Public Class DwgToGeom
                 ' Each comment line must have exactly two whitespace-separated tokens; other lines
                 ' are ignored. A repeated tag makes Dictionary.Add throw.
                 For Each line In blockType.Comment.Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
-                    Dim valuePair = line.Split({}, StringSplitOptions.RemoveEmptyEntries)
+                    Dim valuePair = line.Split(New Char() {}, StringSplitOptions.RemoveEmptyEntries)
                     If valuePair.Length = 2 Then
                         Dim AttributeCode = valuePair(0).Trim
                         Dim AttributeDataType = valuePair(1).Trim.ToUpper

@@ -1,6 +1,6 @@
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Sydevex.Maps.PointNames
-Imports Microsoft.VisualBasic
+Imports VB = Microsoft.VisualBasic
 
 Public Class Labeler
     Sub New()

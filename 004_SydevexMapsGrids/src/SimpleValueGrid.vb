@@ -86,15 +86,15 @@ Partial Public Class SimpleValueGrid
       If Not rowString.Contains("NODATA_value") Then
         Dim Row = (From x In rowString.Split(" ") Where x <> "").ToArray
         For i = 0 To Row.Length - 1
-          If CType(Row(i), Double) = Value.NODATA_value Then
+          If Double.Parse(Row(i), Globalization.CultureInfo.InvariantCulture) = Value.NODATA_value Then
             Value.values(j, i) = Nothing
           Else
-            Value.values(j, i) = CType(Row(i), Double)
+            Value.values(j, i) = Double.Parse(Row(i), Globalization.CultureInfo.InvariantCulture)
           End If
         Next
         j -= 1
       Else
-        Value.NODATA_value = CDbl(rowString.Split(" ").Last)
+        Value.NODATA_value = Double.Parse(rowString.Split(" ").Last, Globalization.CultureInfo.InvariantCulture)
       End If
     Loop
 
@@ -245,17 +245,17 @@ Partial Public Class SimpleValueGrid
     Dim fs As New System.IO.StreamWriter(FileName)
     fs.WriteLine(String.Format("ncols {0}", Me.ncols))
     fs.WriteLine(String.Format("nrows {0}", Me.nrows))
-    fs.WriteLine(String.Format("xllcorner {0}", Me.xllCorner))
-    fs.WriteLine(String.Format("yllcorner {0}", Me.yllCorner))
-    fs.WriteLine(String.Format("cellsize {0}", Me.cellSize))
-    fs.WriteLine(String.Format("NODATA_value {0}", Me.NODATA_value))
+    fs.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "xllcorner {0}", Me.xllCorner))
+    fs.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "yllcorner {0}", Me.yllCorner))
+    fs.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "cellsize {0}", Me.cellSize))
+    fs.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "NODATA_value {0}", Me.NODATA_value))
 
     For i = Me.nrows - 1 To 0 Step -1
       Dim rowValue(Me.ncols - 1) As Double
       For j = 0 To Me.ncols - 1
         rowValue(j) = Me.values(i, j).GetValueOrDefault(Me.NODATA_value)
       Next
-      fs.WriteLine(String.Join(" ", rowValue))
+      fs.WriteLine(String.Join(" ", rowValue.Select(Function(v) v.ToString(Globalization.CultureInfo.InvariantCulture))))
     Next
     fs.Close()
   End Sub
@@ -296,9 +296,9 @@ Partial Public Class SimpleValueGrid
 #Region "GetValuePoint"
   Private Function GetNeighbors(i As Integer, j As Integer, expand As Integer) As IEnumerable(Of GridValue(Of Double?))
     Dim startX As Integer = Math.Max(i - expand, 0)
-    Dim endX As Integer = Math.Min((i + expand), Me.nrows - expand)
+    Dim endX As Integer = Math.Min((i + expand), Me.nrows - 1)
     Dim startY As Integer = Math.Max(j - expand, 0)
-    Dim endY As Integer = Math.Min((j + expand), Me.ncols - expand)
+    Dim endY As Integer = Math.Min((j + expand), Me.ncols - 1)
     Dim vals As New List(Of GridValue(Of Double?))
 
     For ii = startX To endX
@@ -316,7 +316,7 @@ Partial Public Class SimpleValueGrid
   ''' <summary>
   ''' Any method without a Case here returns Nothing.
   ''' </summary>
-  Function GetValue(x As Double, y As Double, interpolationMethod As InterpolationMethod) As [Nullable](Of Double)
+  Overloads Function GetValue(x As Double, y As Double, interpolationMethod As InterpolationMethod) As [Nullable](Of Double)
     Select Case interpolationMethod
       Case interpolationMethod.NearestNeighbor
         Return Me.GetValue(x, y)
@@ -332,7 +332,7 @@ Partial Public Class SimpleValueGrid
   End Function
 
 #Region "Contour Calculation"
-  Public Function GetContourPolygon(zlev As Double, NoDataBehavior As ContourCalculationNoDataBehavior) As List(Of GeoAPI.Geometries.IGeometry)
+  Public Function GetContourPolygon(zlev As Double, NoDataBehavior As ContourCalculationNoDataBehavior) As List(Of IGeometry)
 
 
     ' The copy is offset one cell in each direction, and xll and yll move one cell outward so
@@ -343,12 +343,12 @@ Partial Public Class SimpleValueGrid
         CalculationGrd.values(r + 1, c + 1) = Me.values(r, c)
       Next
     Next
-    Dim contour As List(Of GeoAPI.Geometries.IGeometry) = CalculationGrd.GetContours((New Double() {zlev}), NoDataBehavior).First
+    Dim contour As List(Of IGeometry) = CalculationGrd.GetContours((New Double() {zlev}), NoDataBehavior).First
     Dim polyGonizer As New NetTopologySuite.Operation.Polygonize.Polygonizer
     polyGonizer.Add(contour)
     Return polyGonizer.GetPolygons.ToList
   End Function
-  Public Function GetContours(Interval As Double, NoDataBehavior As ContourCalculationNoDataBehavior) As List(Of GeoAPI.Geometries.IGeometry)
+  Public Function GetContours(Interval As Double, NoDataBehavior As ContourCalculationNoDataBehavior) As List(Of IGeometry)
     Dim minZ As Double = Double.MaxValue
     Dim maxZ As Double = Double.MinValue
     For r As Integer = 0 To (Me.nrows - 1)
@@ -372,7 +372,7 @@ Partial Public Class SimpleValueGrid
     Loop
     Return Me.GetContours(zarray, NoDataBehavior).SelectMany(Function(x) x).ToList
   End Function
-  Public Function GetContours(zlevs As IEnumerable(Of Double), NoDataBehavior As ContourCalculationNoDataBehavior) As List(Of List(Of GeoAPI.Geometries.IGeometry))
+  Public Function GetContours(zlevs As IEnumerable(Of Double), NoDataBehavior As ContourCalculationNoDataBehavior) As List(Of List(Of IGeometry))
     Dim xx(Me.ncols - 1) As Double
     Dim yy(Me.nrows - 1) As Double
 
@@ -386,7 +386,7 @@ Partial Public Class SimpleValueGrid
     Next
 
     ' step through levels
-    Dim contours As New List(Of List(Of GeoAPI.Geometries.IGeometry))
+    Dim contours As New List(Of List(Of IGeometry))
     For Each zlevel As Double In zlevs
       contours.Add(Me.GetContours(zlevel, xx, yy, NoDataBehavior))
     Next
@@ -431,7 +431,7 @@ Partial Public Class SimpleValueGrid
         If dzz > 0 Then ' add the 0 to 1 point.
           Dim dx As Double = xx(ii) - xx(jj)
           Dim dy As Double = yy(ii) - yy(jj)
-          coordinateInterpolation = New GeoAPI.Geometries.Coordinate With {.X = xx(jj) + (dzz * dx), .Y = yy(jj) + (dzz * dy), .Z = zlevel}
+          coordinateInterpolation = New CoordinateZ With {.X = xx(jj) + (dzz * dx), .Y = yy(jj) + (dzz * dy), .Z = zlevel}
           pointArray.Add(coordinateInterpolation)
         End If
       End If
@@ -540,6 +540,9 @@ Partial Public Class SimpleValueGrid
       End If
 
 
+    Else
+      intensityW = q11
+      intensityEW = q21
     End If
     If NE.Y - SW.Y <> 0.0 Then
       If intensityW.HasValue And Not intensityEW.HasValue Then
@@ -553,6 +556,8 @@ Partial Public Class SimpleValueGrid
         Dim weightedValue2 As Double? = weight * intensityEW
         Return weightedValue1 + weightedValue2
       End If
+    Else
+      Return If(intensityW, intensityEW)
     End If
 
   End Function
@@ -740,17 +745,17 @@ Partial Public Class SimpleValueGrid
   Private Function Intersect(p1 As GeoAPI.Geometries.Coordinate,
               p2 As GeoAPI.Geometries.Coordinate,
               p3 As GeoAPI.Geometries.Coordinate,
-              Line As GeoAPI.Geometries.ILineString) As GeoAPI.Geometries.Coordinate()
+              Line As ILineString) As GeoAPI.Geometries.Coordinate()
 
     Dim coordinateArray As New List(Of GeoAPI.Geometries.Coordinate)
-    Dim Triangle As GeoAPI.Geometries.IPolygon = Line.Factory.CreatePolygon(New GeoAPI.Geometries.Coordinate() {p1, p2, p3, p1})
+    Dim Triangle As IPolygon = Line.Factory.CreatePolygon(New GeoAPI.Geometries.Coordinate() {p1, p2, p3, p1})
 
     If Triangle.Intersects(Line) Then
-      Dim geometry1 As GeoAPI.Geometries.IGeometry = Triangle.Intersection(Line)
+      Dim geometry1 As IGeometry = Triangle.Intersection(Line)
       If geometry1.GeometryType <> "Point" Then
-        Dim lineString1 As GeoAPI.Geometries.ILineString = geometry1
+        Dim lineString1 As ILineString = geometry1
         For a = 0 To lineString1.NumPoints - 1
-          Dim p As New GeoAPI.Geometries.Coordinate(geometry1.Coordinates(a).X, geometry1.Coordinates(a).Y, PointZFrom3Points(p1, p2, p3, geometry1.Coordinates(a)))
+          Dim p As New CoordinateZ(geometry1.Coordinates(a).X, geometry1.Coordinates(a).Y, PointZFrom3Points(p1, p2, p3, geometry1.Coordinates(a)))
           coordinateArray.Add(p)
         Next
       End If
@@ -770,9 +775,9 @@ Partial Public Class SimpleValueGrid
   ''' collinear in plan, or norm.Z is zero and the division fails.
   ''' </summary>
   Private Function PointZFrom3Points(P1 As GeoAPI.Geometries.Coordinate, P2 As GeoAPI.Geometries.Coordinate, P3 As GeoAPI.Geometries.Coordinate, Point As GeoAPI.Geometries.Coordinate) As Double
-    Dim v1 As New GeoAPI.Geometries.Coordinate
-    Dim v2 As New GeoAPI.Geometries.Coordinate
-    Dim norm As New GeoAPI.Geometries.Coordinate
+    Dim v1 As New CoordinateZ
+    Dim v2 As New CoordinateZ
+    Dim norm As New CoordinateZ
 
 
     v1.X = P2.X - P1.X
@@ -790,7 +795,7 @@ Partial Public Class SimpleValueGrid
 
   End Function
   Private Function CrossProduct(aPoint As GeoAPI.Geometries.Coordinate, bPoint As GeoAPI.Geometries.Coordinate) As GeoAPI.Geometries.Coordinate
-    Dim result As New GeoAPI.Geometries.Coordinate(
+    Dim result As New CoordinateZ(
     aPoint.Y * bPoint.Z - aPoint.Z * bPoint.Y,
     aPoint.Z * bPoint.X - aPoint.X * bPoint.Z,
     aPoint.X * bPoint.Y - aPoint.Y * bPoint.X)

@@ -335,10 +335,10 @@ namespace Sydevex.Maps.Controls
           // name. For example, three "Topo" entries become "Topo", "Topo_1" and "Topo_2".
           var old = dups.FirstOrDefault(x => x.Item1.Equals(urlName));
           var curr = old != null ? old.Item2 + 1 : 1;
-          var newName = urlName + "_" + curr;
+          var newName = urlName.Trim() + "_" + curr;
 
           if (old != null) dups.Remove(old);
-          entries.Add(newName, uri);
+          entries.Add(newName, uri.Trim());
           dups.Add(new Tuple<string, int>(urlName, curr));
         }
       }
