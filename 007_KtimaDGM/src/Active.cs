@@ -253,14 +253,14 @@ namespace KtimaDGM
         }
 
         /// <summary>
-        /// Returns (xrefs detached, 0). The database is disposed when the using block ends.
+        /// Returns (xrefs detached, 0). The document is locked while the xrefs are detached.
         /// </summary>
         public static (int, int) DetachAllXrefs()
         {
             int countBind = 0;
             int countLocked = 0;
 
-            using (Database)
+            using (Document.LockDocument())
             {
                 using (Transaction tr = Database.TransactionManager.StartTransaction())
                 {
@@ -375,7 +375,8 @@ namespace KtimaDGM
                 // Pattern scale is the given scale divided by 200, so a scale of 500 gives 2.5.
                 hatch.PatternScale = scale / 200.0;
                 hatch.SetHatchPattern(HatchPatternType.PreDefined, pattern);
-                AppendEntity(hatch);
+                model.AppendEntity(hatch);
+                trans.AddNewlyCreatedDBObject(hatch, true);
 
                 // Largest area first, so the outer boundary becomes the first loop and the smaller
                 // ones follow as holes.

@@ -5,7 +5,7 @@ using Autodesk.AutoCAD.EditorInput;
 using System.Collections.Generic;
 using System.Linq;
 
-using GeoAPI.Geometries;
+using NetTopologySuite.Geometries;
 
 namespace KtimaDGM
 {

@@ -1,7 +1,6 @@
 using Autodesk.AutoCAD.Geometry;
 using Sydevex.Maps.Extensions;
 using Sydevex.Maps.Transforms;
-using GeoAPI.Geometries;
 using NetTopologySuite.CoordinateSystems.Transformations;
 using NetTopologySuite.Geometries;
 using System;

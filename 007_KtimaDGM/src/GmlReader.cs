@@ -1,5 +1,4 @@
 using Autodesk.AutoCAD.DatabaseServices;
-using GeoAPI.Geometries;
 using NetTopologySuite.Geometries;
 using System;
 using System.Collections.Generic;
@@ -111,7 +110,7 @@ namespace KtimaDGM
         {
             stringPoint = stringPoint.Replace(",", ".");
             LinearRing lr = new LinearRing(stringPoint
-                .Split()
+                .Split((char[])null, StringSplitOptions.RemoveEmptyEntries)
                 .ToList()
                 .Select(x => double.Parse(x, CultureInfo.InvariantCulture))
                 .Select((x, i) => new { Index = i, Value = x })

@@ -13,7 +13,6 @@ using Autodesk.AutoCAD.Runtime;
 using Autodesk.AutoCAD.DatabaseServices;
 using Autodesk.AutoCAD.Geometry;
 using Autodesk.AutoCAD.Colors;
-using GeoAPI.Geometries;
 using Sydevex.Maps;
 using Sydevex.Maps.Dwg;
 using Sydevex.Maps.Topology;
@@ -21,7 +20,7 @@ using KtimaDGM.Classes;
 using KtimaDGM.Classes.GeotemLabeler;
 using KtimaDGM.Geometries;
 using Sydevex.Maps.Extensions;
-using GmlReader;
+using static KtimaDGM.GmlReader;
 using Point = KtimaDGM.Geometries.Point;
 
 
@@ -748,12 +747,13 @@ namespace KtimaDGM
             }
 
             double intersLength = 0;
-            // Merging repeats until a pass returns zero. The break stops the loop if pieces remain
-            // that touch no new parcel, which would otherwise loop forever.
+            // Merging repeats while a pass absorbs some piece. The break stops the loop if pieces
+            // remain that touch no new parcel, which would otherwise loop forever.
             while (toExamine.Any())
             {
+                int before = toExamine.Count;
                 intersLength = ExamineGeotems(toExamine, newDgm, intersLength);
-                if (intersLength == 0)
+                if (toExamine.Count == before)
                     break;
             }
 
@@ -782,8 +782,8 @@ namespace KtimaDGM
         /// <summary>
         /// For every unassigned piece, finds its longest shared border with any new parcel. Each
         /// new parcel then absorbs the pieces whose shared length with it equals one of those
-        /// maxima. The return value is the last intersection length computed, and the caller treats
-        /// zero as "no progress".
+        /// maxima. The return value is the last intersection length computed; the caller judges
+        /// progress by the pieces left.
         /// </summary>
         private static double ExamineGeotems(List<Geotem> toExamine, List<Geotem> newDgm, double intersLength)
         {
@@ -895,9 +895,9 @@ namespace KtimaDGM
                 {
                     segs.Add(g.Poly);
                 }
-                // The Cast requires every boundary to be a single LineString. A parcel with holes
-                // has a multi-line boundary and fails the cast.
-                var segTest = segs.Cast<ILineString>().ToList();
+                // A parcel with holes has a multi-line boundary, so boundaries are split into their
+                // lines.
+                var segTest = segs.SelectMany(x => x.Explode<ILineString>()).ToList();
                 var segsClean = segTest.BreakCrossing();
                 var polygonizer = new Polygonizer();
 
@@ -912,7 +912,7 @@ namespace KtimaDGM
 
                 foreach (IGeometry item in (System.Collections.Generic.IList<IGeometry>)polygonizer.GetPolygons())
                 {
-                    var polyline = Active.LowReverseConverter.GetPolyline((ILinearRing)item.Boundary);
+                    var polyline = Active.LowReverseConverter.GetPolyline(((IPolygon)item).Shell);
 
                     // Creating the layer inside the loop relies on CreateLayer tolerating an
                     // existing layer.
@@ -963,7 +963,7 @@ namespace KtimaDGM
                 segs.Add(g.Poly);
             }
 
-            var segTest = segs.Cast<ILineString>().ToList();
+            var segTest = segs.SelectMany(x => x.Explode<ILineString>()).ToList();
             var segsClean = segTest.BreakCrossing();
             var polygonizer = new Polygonizer();
 
@@ -977,7 +977,7 @@ namespace KtimaDGM
 
             foreach (IGeometry item in (System.Collections.Generic.IList<IGeometry>)polygonizer.GetPolygons())
             {
-                var polyline = Active.LowReverseConverter.GetPolyline((ILinearRing)item.Boundary);
+                var polyline = Active.LowReverseConverter.GetPolyline(((IPolygon)item).Shell);
                 Active.CreateLayer("VST_FINAL", Color.FromColorIndex(Autodesk.AutoCAD.Colors.ColorMethod.ByAci, (short)2), LineWeight.ByLineWeightDefault);
                 polyline.Layer = "VST_FINAL";
                 Active.AppendEntity(polyline);
@@ -1543,7 +1543,7 @@ namespace KtimaDGM
 
         /// <summary>
         /// Rebuilds registry parcels from cleaned lines. Each cleaned ring becomes a polygon, which
-        /// takes its code from an identical original, from an original whose boundary lies within
+        /// takes its code from an identical original, from an original whose outer ring lies within
         /// 0.3 of it, or from a code text inside it. If none applies it gets "ΤΡΥΠΑ". Polygons
         /// covering others then have those cut out.
         /// </summary>
@@ -1558,13 +1558,12 @@ namespace KtimaDGM
                 // Each cleaned line must be closed, or CreatePolygon throws.
                 var newLinePolygon = Active.LowGeometryFactory.CreatePolygon(lines.Coordinates);
 
-                // X comes from the polygon's interior point but Y and Z from the line's, so the
-                // label may sit outside the polygon.
-                Point3d newLineInteriorPoint = new Point3d(newLinePolygon.InteriorPoint.X, lines.InteriorPoint.Y, lines.InteriorPoint.Z);
+                // The label point is the polygon's interior point, so it lies inside the polygon.
+                Point3d newLineInteriorPoint = new Point3d(newLinePolygon.InteriorPoint.X, newLinePolygon.InteriorPoint.Y, 0);
 
                 foreach (var result in results)
                 {
-                    if (result.Polygon.Equals(newLinePolygon))
+                    if (result.Polygon.Equals(newLinePolygon) && !prosnewResExisting.Any(x => x.Polygon == result.Polygon))
                     {
                         prosnewResExisting.Add(new Result
                         {
@@ -1580,10 +1579,10 @@ namespace KtimaDGM
 
                 if (!results.Any(x => x.Polygon.Equals(newLinePolygon)))
                 {
-                    if (results.Any(x => x.Polygon.Boundary.Within(newLinePolygon.Boundary.Buffer(0.3))))
+                    if (results.Any(x => x.Polygon.ExteriorRing.Within(newLinePolygon.Boundary.Buffer(0.3))))
                     {
                         // Single throws when several originals lie within the buffer of this ring.
-                        var found = results.Single(x => x.Polygon.Boundary.Within(newLinePolygon.Boundary.Buffer(0.3)));
+                        var found = results.Single(x => x.Polygon.ExteriorRing.Within(newLinePolygon.Boundary.Buffer(0.3)));
                         prosnewResExisting.Add(new Result
                         {
                             Date = results.First().Date,
@@ -1594,7 +1593,7 @@ namespace KtimaDGM
                         });
                     }
 
-                    if (!results.Any(x => x.Polygon.Within(newLinePolygon)))
+                    else if (!results.Any(x => x.Polygon.Within(newLinePolygon)))
                     {
                         if (!results.Any(x => Active.LowGeometryFactory.CreatePoint(Active.LowConverter.GetCoordinate(x.TxtPosition)).Within(newLinePolygon)))
                         {
@@ -1916,7 +1915,7 @@ namespace KtimaDGM
 
         }
 
-        public static Point3d ToPoint3d(GeoAPI.Geometries.Coordinate coo)
+        public static Point3d ToPoint3d(Coordinate coo)
         {
             return new Point3d(coo.X, coo.Y, coo.Z);
         }

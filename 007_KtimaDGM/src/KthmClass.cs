@@ -4,7 +4,6 @@ using System.Linq;
 using Autodesk.AutoCAD.DatabaseServices;
 using Sydevex.Maps.Dwg;
 using Autodesk.AutoCAD.EditorInput;
-using GeoAPI.Geometries;
 using NetTopologySuite.Geometries;
 using Sydevex.Maps.Topology;
 using System.Collections.ObjectModel;
@@ -249,7 +248,7 @@ namespace KtimaDGM
                                 }
 
                             }
-                            else if (entId.ObjectClass.Name.Contains("Polyline")
+                            else if (entId.ObjectClass.Name == "AcDbPolyline"
                                       && this.AcceptPolyline == PolylineAcceptEnum.AcceptOnlyClosedPolyline
                                       && ((Polyline)(entId.GetObject(OpenMode.ForRead))).NumberOfVertices > 2)
                             {

@@ -8,7 +8,6 @@ using System.Windows.Forms;
 using Autodesk.AutoCAD.DatabaseServices;
 using Autodesk.AutoCAD.EditorInput;
 using Autodesk.AutoCAD.Geometry;
-using GeoAPI.Geometries;
 using Sydevex.Maps.Extensions;
 using KtimaDGM.UI;
 using NetTopologySuite;
@@ -461,8 +460,8 @@ namespace KtimaDGM
         {
             ShapeFile ShpFile = new ShapeFile(file);
             string cpgFile = null;
-            // If a readable .cpg exists, the codepage argument is used as-is. An empty codepage
-            // then makes GetEncoding throw.
+            // If a readable .cpg exists, the codepage argument is used as-is; an empty codepage
+            // takes the .cpg's.
             if (!string.IsNullOrEmpty(ShpFile.CodepageFromCpg()))
             {
                 cpgFile = Path.Combine(Path.GetDirectoryName(file), Path.GetFileNameWithoutExtension(file)) +
@@ -485,7 +484,7 @@ namespace KtimaDGM
             }
             else
             {
-                ShpFile.Encoding = Encoding.GetEncoding(codepage);
+                ShpFile.Encoding = Encoding.GetEncoding(string.IsNullOrEmpty(codepage) ? ShpFile.CodepageFromCpg() : codepage);
             }
 
             return ShpFile;
@@ -499,22 +498,22 @@ namespace KtimaDGM
             if (geom.OgcGeometryType == OgcGeometryType.Point)
             {
                 // For a point, InteriorPoint is the point itself.
-                entities.Add(GetCentroid(geom.InteriorPoint.Coordinate, options, ft, layer, elev));
+                var point = GetCentroid(geom.InteriorPoint.Coordinate, options, ft, layer, elev);
+                if (point != null) entities.Add(point);
             }
             else if (geom.OgcGeometryType == OgcGeometryType.LineString)
             {
                 foreach (var ent in Active.LowReverseConverter.GetEntities(geom))
                 {
                     AppendLayerAndElevationToEnt(entities, elev, ent, layer);
+                }
 
-                    if (createHatch)
-                    {
-                        // The geometry is converted a second time for the hatch, once per
-                        // converted entity, so a geometry that yields several entities gets
-                        // several hatches.
-                        Active.CreateHatch(layer, "SOLID", 1,
-                            Active.LowReverseConverter.GetEntities(geom).Cast<Polyline>().ToList());
-                    }
+                if (createHatch && ((ILineString)geom).IsClosed)
+                {
+                    // The geometry is converted a second time for the hatch, whose boundary
+                    // polylines CreateHatch appends; only a closed line bounds an area.
+                    Active.CreateHatch(layer, "SOLID", 1,
+                        Active.LowReverseConverter.GetEntities(geom).Cast<Polyline>().ToList());
                 }
             }
             else
@@ -522,10 +521,14 @@ namespace KtimaDGM
                 foreach (var ent in Active.LowReverseConverter.GetEntities(geom))
                 {
                     AppendLayerAndElevationToEnt(entities, elev, ent, layer);
-                    if (createHatch)
+                }
+                if (createHatch)
+                {
+                    // One hatch per polygon: its outer ring and its holes.
+                    foreach (var part in geom.Explode<IPolygon>())
                     {
                         Active.CreateHatch(layer, "SOLID", 1,
-                            Active.LowReverseConverter.GetEntities(geom).Cast<Polyline>().ToList());
+                            Active.LowReverseConverter.GetEntities(part).Cast<Polyline>().ToList());
                     }
                 }
             }
@@ -578,13 +581,13 @@ namespace KtimaDGM
         private static Entity GetCentroid(Coordinate coordinate, ReadOptions options, FeatureDataRow ft, string layer,
             double elev)
         {
-            // Returns null for CentroidTypeEnum.None, and the callers add that null to the entity
-            // list. Only polygon centroids are guarded by the None check.
+            // Returns null for CentroidTypeEnum.None, which the callers leave out. A point or a
+            // text goes on the given layer.
             Entity result = null;
             Point3d point3D = new Point3d(coordinate.X, coordinate.Y, elev);
             if (options.CentroidOption.CentroidType == CentroidTypeEnum.Point)
             {
-                result = new DBPoint(point3D);
+                result = new DBPoint(point3D) { Layer = layer };
             }
             else if (options.CentroidOption.CentroidType == CentroidTypeEnum.Text)
             {

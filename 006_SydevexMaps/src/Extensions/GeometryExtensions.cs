@@ -74,7 +74,8 @@ namespace Sydevex.Maps.Extensions
             var li = new RobustLineIntersector();
             foreach (var line in lines.SelectMany(g => g.Explode<LineString>()))
             {
-                var otherLines = others.SelectMany(g => g.Explode<LineString>()).Where(o => o != line).ToList();
+                var otherLines = others.SelectMany(g => g.Explode<LineString>())
+                    .Where(o => o != line && o.EnvelopeInternal.Distance(line.EnvelopeInternal) <= tolerance).ToList();
                 var pm = line.Factory.PrecisionModel;
                 var c = line.Coordinates;
                 var coords = new CoordinateList { c[0] };

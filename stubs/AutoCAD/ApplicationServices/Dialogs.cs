@@ -70,7 +70,30 @@ namespace Autodesk.AutoCAD.Windows
 {
     public class Window : IWin32Window
     {
+        private System.Windows.Forms.Form form;
+
         public IntPtr Handle => IntPtr.Zero;
-        public string Text { get; set; } = "AutoCAD";
+
+        /// <summary>The title of a hidden form that stands for the CAD's window among the open forms, so that
+        /// VB's AppActivate(MainWindow.Text) finds it.</summary>
+        public string Text
+        {
+            get { return Form.Text; }
+            set { Form.Text = value; }
+        }
+
+        private System.Windows.Forms.Form Form
+        {
+            get
+            {
+                if (form == null)
+                {
+                    form = new System.Windows.Forms.Form { Text = "AutoCAD", ShowInTaskbar = false };
+                    form.Show();
+                    form.Hide();
+                }
+                return form;
+            }
+        }
     }
 }

@@ -64,7 +64,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
 
     /// <summary>A block definition (or model/paper space): an ordered list of entities.</summary>
     [RXName("AcDbBlockTableRecord")]
-    public class BlockTableRecord : SymbolTableRecord, IEnumerable
+    public partial class BlockTableRecord : SymbolTableRecord, IEnumerable
     {
         public const string ModelSpace = "*Model_Space";
         public const string PaperSpace = "*Paper_Space";
@@ -77,8 +77,6 @@ namespace Autodesk.AutoCAD.DatabaseServices
         public string Comments { get => comments; set => Set(ref comments, value ?? ""); }
         public bool IsAnonymous => Name.StartsWith("*U", StringComparison.OrdinalIgnoreCase);
         public bool IsLayout => Name.Equals(ModelSpace, StringComparison.OrdinalIgnoreCase) || Name.Equals(PaperSpace, StringComparison.OrdinalIgnoreCase);
-        public bool IsFromExternalReference => false;
-        public XrefStatus XrefStatus => XrefStatus.NotAnXref;
         public bool HasAttributeDefinitions => db != null && db.Entities(this).Any(e => e is AttributeDefinition);
 
         public ObjectId AppendEntity(Entity entity)

@@ -3,7 +3,7 @@
 // thread ticks inside the dialog's message loop: the dialog and its controls are written to the command
 // line, and each answer line is applied: "name=value" sets a control (a list or drop-down takes an item's
 // text or its number), a button's text or name clicks it, an empty line clicks the default (accept)
-// button, "*Cancel*" or the end of input closes the dialog with Cancel.
+// button if there is one, "*Cancel*" or the end of input closes the dialog with Cancel.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -18,7 +18,8 @@ namespace AcadHost
     public static class FormDriver
     {
         private static Timer timer;
-        private static bool busy;
+        // The dialogs being answered; a button may open another dialog on top (answered first).
+        private static readonly HashSet<Form> driving = new HashSet<Form>();
 
         public static void Start()
         {
@@ -30,12 +31,11 @@ namespace AcadHost
 
         private static void Drive()
         {
-            if (busy) return;
-            var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible && !f.IsDisposed);
+            var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible && !f.IsDisposed && !driving.Contains(f));
             if (form == null) return;
-            busy = true;
+            driving.Add(form);
             try { Answer(form); }
-            finally { busy = false; }
+            finally { driving.Remove(form); }
         }
 
         private static void Answer(Form form)
@@ -46,12 +46,17 @@ namespace AcadHost
             {
                 var line = CommandLine.Ask("Dialog> ");
                 if (line == null || line == "*Cancel*") { Close(form, DialogResult.Cancel); return; }
-                if (line == "") { Click(form, form.AcceptButton as Button ?? Buttons(form).FirstOrDefault()); continue; }
+                if (line == "")
+                {
+                    if (form.AcceptButton is Button accept) Click(form, accept);
+                    else CommandLine.Out.WriteLine("  no default button: type a button's text, name=value, or *Cancel*");
+                    continue;
+                }
                 var eq = line.IndexOf('=');
                 if (eq > 0)
                 {
                     var name = line.Substring(0, eq).Trim();
-                    var control = Controls(form).FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase));
+                    var control = Controls(form).FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) ?? Labelled(form, name);
                     var error = control == null ? "no control " + name : Set(control, line.Substring(eq + 1).Trim());
                     if (error != null) CommandLine.Out.WriteLine("  " + error);
                     continue;
@@ -65,7 +70,6 @@ namespace AcadHost
 
         private static void Click(Form form, Button button)
         {
-            if (button == null) { Close(form, DialogResult.OK); return; }
             button.PerformClick();
             Application.DoEvents();
         }
@@ -86,6 +90,13 @@ namespace AcadHost
                 yield return c;
                 foreach (var d in Controls(c)) yield return d;
             }
+        }
+
+        /// <summary>An unnamed control right of the label with that text, on its row ("File name" in file dialogs).</summary>
+        private static Control Labelled(Form form, string label)
+        {
+            var l = Controls(form).OfType<Label>().FirstOrDefault(x => x.Visible && string.Equals(Plain(x.Text).TrimEnd(':'), label, StringComparison.OrdinalIgnoreCase));
+            return l == null ? null : Controls(form).Where(c => c.Name == "" && c.Visible && !(c is Label) && c.Parent == l.Parent && Math.Abs(c.Top - l.Top) < 8 && c.Left > l.Left).OrderBy(c => c.Left).FirstOrDefault();
         }
 
         private static IEnumerable<Button> Buttons(Form form) => Controls(form).OfType<Button>().Where(b => b.Visible && b.Enabled);

@@ -60,7 +60,7 @@ namespace SharpMap.Layers
             OutputFormats = new Collection<string>();
             ContinueOnError = true;
             TimeOut = 10000;
-            ReadCapabilities(XDocument.Parse(Fetch(AddQuery(url, "SERVICE=WMS&VERSION=1.1.1&REQUEST=GetCapabilities"), out _)));
+            ReadCapabilities(XDocument.Parse(System.Text.Encoding.UTF8.GetString(Fetch(AddQuery(url, "SERVICE=WMS&VERSION=1.1.1&REQUEST=GetCapabilities"), out _))));
         }
 
         public Collection<string> OutputFormats { get; }
@@ -97,10 +97,11 @@ namespace SharpMap.Layers
         {
             try
             {
-                var data = Fetch(GetRequestUrl(map.Envelope, map.Size), out var contentType, binary: true);
+                var data = Fetch(GetRequestUrl(map.Envelope, map.Size), out var contentType);
                 if (contentType != null && !contentType.StartsWith("image", StringComparison.OrdinalIgnoreCase))
-                    throw new WebException("The WMS server answered " + contentType + " instead of an image");
-                using (var img = Image.FromStream(new MemoryStream(Convert.FromBase64String(data))))
+                    throw new WebException("The WMS server answered " + contentType + " instead of an image: "
+                        + System.Text.Encoding.UTF8.GetString(data));
+                using (var img = Image.FromStream(new MemoryStream(data)))
                     g.DrawImage(img, new Rectangle(0, 0, map.Size.Width, map.Size.Height));
             }
             catch (Exception) when (ContinueOnError) { }
@@ -112,8 +113,8 @@ namespace SharpMap.Layers
             return baseUrl.EndsWith("?") || baseUrl.EndsWith("&") ? baseUrl + query : baseUrl + "&" + query;
         }
 
-        /// <summary>GET; text answers as they are, images (binary) as base64.</summary>
-        private string Fetch(string requestUrl, out string contentType, bool binary = false)
+        /// <summary>GET; the answer's bytes.</summary>
+        private byte[] Fetch(string requestUrl, out string contentType)
         {
             var req = (HttpWebRequest)WebRequest.Create(requestUrl);
             req.Timeout = TimeOut;
@@ -125,7 +126,7 @@ namespace SharpMap.Layers
             {
                 contentType = resp.ContentType;
                 s.CopyTo(ms);
-                return binary ? Convert.ToBase64String(ms.ToArray()) : System.Text.Encoding.UTF8.GetString(ms.ToArray());
+                return ms.ToArray();
             }
         }
 
@@ -138,7 +139,7 @@ namespace SharpMap.Layers
             ServiceDescription = new Web.Wms.WmsServiceDescription
             {
                 Title = Val(service, "Title"), Abstract = Val(service, "Abstract"),
-                AccessConstraints = Val(service, "AccessConstraints").Trim() is var a && a.Equals("none", StringComparison.OrdinalIgnoreCase) ? "" : a,
+                AccessConstraints = Val(service, "AccessConstraints").Trim(),
                 Fees = Val(service, "Fees")
             };
             var capability = El(root, "Capability");

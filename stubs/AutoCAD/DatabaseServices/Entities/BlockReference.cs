@@ -9,7 +9,7 @@ using Autodesk.AutoCAD.Runtime;
 namespace Autodesk.AutoCAD.DatabaseServices
 {
     [RXName("AcDbBlockReference", Dxf = "INSERT")]
-    public class BlockReference : Entity
+    public partial class BlockReference : Entity
     {
         private Point3d position;
         private ObjectId blockTableRecord;

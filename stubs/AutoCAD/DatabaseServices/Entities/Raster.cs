@@ -101,7 +101,9 @@ namespace Autodesk.AutoCAD.DatabaseServices
             AssertWriteEnabled();
             try
             {
-                using (var img = System.Drawing.Image.FromFile(sourceFileName))
+                var jp2 = Jp2Header.Size(sourceFileName);
+                if (jp2 != null) size = jp2.Value;
+                else using (var img = System.Drawing.Image.FromFile(sourceFileName))
                     size = new Vector2d(img.Width, img.Height);
                 loaded = true;
             }

@@ -1,0 +1,46 @@
+// Stands in for the slippy-map tile servers (OpenStreetMap, OpenCycleMap, MapQuest, XYZ templates): any
+// request whose path ends in /z/x/y.png (or .jpg/.jpeg), or that carries x, y and z in its query, gets a
+// plain 256 x 256 tile of that format naming its z/x/y.
+using System;
+using System.Net;
+using System.Text.RegularExpressions;
+
+namespace MapServer
+{
+    public class TileService : IHttpService
+    {
+        private static readonly Regex PathTile = new Regex(@"/(\d+)/(\d+)/(\d+)\.(png|jpe?g)$", RegexOptions.IgnoreCase);
+
+        private static bool TryTile(HttpListenerRequest request, out int z, out int x, out int y, out string ext)
+        {
+            var m = PathTile.Match(request.Url.AbsolutePath);
+            if (m.Success)
+            {
+                ext = m.Groups[4].Value;
+                return int.TryParse(m.Groups[1].Value, out z) & int.TryParse(m.Groups[2].Value, out x) & int.TryParse(m.Groups[3].Value, out y);
+            }
+            ext = "png";
+            return int.TryParse(Program.Param(request, "z"), out z) & int.TryParse(Program.Param(request, "x"), out x)
+                & int.TryParse(Program.Param(request, "y"), out y);
+        }
+
+        public bool CanHandle(HttpListenerRequest request)
+        {
+            return TryTile(request, out _, out _, out _, out _);
+        }
+
+        public void Handle(HttpListenerContext context)
+        {
+            TryTile(context.Request, out int z, out int x, out int y, out string ext);
+            long n = 1L << Math.Min(z, 30);
+            if (z > 22 || x < 0 || y < 0 || x >= n || y >= n)
+            {
+                Program.Reply(context, 404, "text/plain", "no tile " + z + "/" + x + "/" + y);
+                return;
+            }
+            var format = PlainImage.Format(ext);
+            var bytes = PlainImage.Render(256, 256, format, context.Request.Url.Host + "/" + z, z + "/" + x + "/" + y);
+            PlainImage.Reply(context, bytes, PlainImage.Mime(format));
+        }
+    }
+}
