@@ -210,7 +210,7 @@ namespace Sydevex.LiveLockerClient.AppCode
             else
                 isActivated = false;
 
-            var isTrialInValid = TrialResponse.TrialStatus == TrialLicenseStatus.NotActivated ||
+            var isTrialInValid = TrialResponse.TrialStatus == TrialLicenseStatus.NoTrial ||
                                  TrialResponse.TrialStatus == TrialLicenseStatus.LicenseExists;
 
             if (isActivated && isTrialInValid)

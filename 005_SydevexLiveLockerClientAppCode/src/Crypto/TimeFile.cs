@@ -64,7 +64,7 @@ namespace Sydevex.LiveLockerClient.AppCode.Crypto
 
         private static string ToTextFormat(this DateTime? date)
         {
-            return !date.HasValue ? string.Empty : date.Value.ToString(_format);
+            return !date.HasValue ? string.Empty : date.Value.ToString(_format, CultureInfo.InvariantCulture);
         }
 
         private static DateTime? ToDateFormat(this string value)
