@@ -338,10 +338,11 @@ Public Class clsGeoRefImage
         Dim Den2 As UInt32 = BitConverter.ToUInt32(propItem.Value, 20)
         Dim lon As Degree
         ' With a zero denominator the division gives infinity or NaN and CInt throws
-        ' OverflowException. CInt also rounds fractional degrees and minutes to whole numbers.
+        ' OverflowException. CInt also rounds fractional degrees to whole numbers; fractional
+        ' minutes go on into the seconds.
         lon.Deg = CInt(Deg / Den)
-        lon.Min = CInt(Min / Den1)
-        lon.Sec = CDbl(Sec / Den2)
+        lon.Min = Fix(Min / Den1)
+        lon.Sec = CDbl(Sec / Den2) + (Min / Den1 - lon.Min) * 60
         ' Property 4 is EXIF GPSLongitude, stored in lat, so the first TwPoint argument receives
         ' the longitude.
         propItem = image.GetPropertyItem(4)
@@ -353,8 +354,8 @@ Public Class clsGeoRefImage
         Den2 = BitConverter.ToUInt32(propItem.Value, 20)
         Dim lat As Degree
         lat.Deg = CInt(Deg / Den)
-        lat.Min = CInt(Min / Den1)
-        lat.Sec = CDbl(Sec / Den2)
+        lat.Min = Fix(Min / Den1)
+        lat.Sec = CDbl(Sec / Den2) + (Min / Den1 - lat.Min) * 60
         Return New TwPoint(Degree2Double(lat), Degree2Double(lon))
     End Function
 

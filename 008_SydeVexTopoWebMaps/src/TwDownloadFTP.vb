@@ -54,6 +54,7 @@ Class TwDownloadFTP
         pPoint.Y = Int(pPoint.Y / tileHeight) * tileHeight
 
         Dim file As String = ""
+        Dim foundWidth, foundHeight As Double
 
         Try
 
@@ -68,22 +69,21 @@ Class TwDownloadFTP
             Loop While file = "" And i <= 2
 
             Dim wc As New WebClient
-            If ImageFileName.EndsWith("\") Then
+            If ImageFileName.EndsWith(IO.Path.DirectorySeparatorChar) Then
                 ImageFileName = ImageFileName & file.Substring(file.LastIndexOf("/") + 1)
             End If
 
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
             wc.DownloadFile(file, ImageFileName)
 
-            ' i is one past the level that was found, so 5^(i-1) gives that level's tile size. The
-            ' fields change in place, so later calls on this instance start from the larger size.
-            tileHeight = tileHeight * (5 ^ (i - 1))
-            tileWidth = tileWidth * (5 ^ (i - 1))
+            ' i is one past the level that was found, so 5^(i-1) gives that level's tile size.
+            foundHeight = tileHeight * (5 ^ (i - 1))
+            foundWidth = tileWidth * (5 ^ (i - 1))
 
             ' The larger size is a multiple of the finest, so snapping again gives the corner of
             ' the downloaded tile.
-            pPoint.X = Int(pPoint.X / tileWidth) * tileWidth
-            pPoint.Y = Int(pPoint.Y / tileHeight) * tileHeight
+            pPoint.X = Int(pPoint.X / foundWidth) * foundWidth
+            pPoint.Y = Int(pPoint.Y / foundHeight) * foundHeight
 
         Catch
             Return False
@@ -99,21 +99,22 @@ Class TwDownloadFTP
                 tPoint = TwConv.TransformTo(tPoint, ftpEPSG, TwEPSG, CustomMet)
                 Dim p1 As New Point2d(tPoint.X, tPoint.Y)
 
-                tPoint = New TwPoint(pPoint.X, pPoint.Y + tileHeight)
+                tPoint = New TwPoint(pPoint.X, pPoint.Y + foundHeight)
                 tPoint = TwConv.TransformTo(tPoint, ftpEPSG, TwEPSG, CustomMet)
                 Dim p2 As New Point2d(tPoint.X, tPoint.Y)
 
-                tPoint = New TwPoint(pPoint.X + tileWidth, pPoint.Y + tileHeight)
+                tPoint = New TwPoint(pPoint.X + foundWidth, pPoint.Y + foundHeight)
                 tPoint = TwConv.TransformTo(tPoint, ftpEPSG, TwEPSG, CustomMet)
                 Dim p3 As New Point2d(tPoint.X, tPoint.Y)
 
-                tPoint = New TwPoint(pPoint.X + tileWidth, pPoint.Y)
+                tPoint = New TwPoint(pPoint.X + foundWidth, pPoint.Y)
                 tPoint = TwConv.TransformTo(tPoint, ftpEPSG, TwEPSG, CustomMet)
                 Dim p4 As New Point2d(tPoint.X, tPoint.Y)
 
                 ' The insert takes the lower-left origin and the far ends of the left and bottom
                 ' edges.
-                InsertWebMap(ImageFileName, ShowImage, UniformScale, p1, p2, p4)
+                Dim imageId As ObjectId = InsertWebMap(ImageFileName, ShowImage, UniformScale, p1, p2, p4)
+                If ImageSaveGeoref Then ExportTfw(imageId)
 
 
             Catch

@@ -23,6 +23,21 @@ Class TwDownloadGoogleEarth
     ''' </summary>
     Public IsValid As Boolean = True
 
+    ''' <summary>
+    ''' Starts or attaches to the Google Earth viewer and waits until it is ready. IsValid is False
+    ''' when the viewer cannot be reached (not installed).
+    ''' </summary>
+    Public Sub New()
+        Try
+            GE = CreateObject("GoogleEarth.ApplicationGE")
+            While Not GE.IsInitialized
+                System.Windows.Forms.Application.DoEvents()
+            End While
+        Catch ex As Exception
+            IsValid = False
+        End Try
+    End Sub
+
     Function GetCurentMapImage(ByVal db As Database, ByVal ImageFileName As String,
                                ByVal ShowImage As Boolean, ByVal UniformScale As Boolean, ByVal ImageSaveGeoref As Boolean) As Boolean
 
@@ -231,7 +246,7 @@ Class TwDownloadGoogleEarth
 
         Try
             ' Opens the file with its associated program. A failure to start it is ignored.
-            System.Diagnostics.Process.Start(fileName)
+            OpenDocument(fileName)
         Catch
         End Try
     End Sub
@@ -252,7 +267,7 @@ Class TwDownloadGoogleEarth
 
         Dim fileName As String = Path.GetTempPath
         ' A fixed name, so each call replaces the previous file.
-        If fileName.EndsWith("\") Then fileName &= "twm.kml" Else fileName &= "\twm.kml"
+        If fileName.EndsWith(Path.DirectorySeparatorChar) Then fileName &= "twm.kml" Else fileName &= Path.DirectorySeparatorChar & "twm.kml"
 
         Dim tw As New IO.StreamWriter(fileName)
         tw.Write(kmlstring)
@@ -260,7 +275,7 @@ Class TwDownloadGoogleEarth
         tw.Dispose()
 
         Try
-            System.Diagnostics.Process.Start(fileName)
+            OpenDocument(fileName)
         Catch
         End Try
 
@@ -270,7 +285,7 @@ Class TwDownloadGoogleEarth
         System.Threading.Thread.Sleep(1000)
 
         fileName = Path.GetTempPath
-        fileName &= "\twm_sv.kml"
+        fileName &= Path.DirectorySeparatorChar & "twm_sv.kml"
         kmlstring = My.Settings.kmlSV
 
         kmlstring = kmlstring.Replace("[lat]", p2.Y)
@@ -280,7 +295,7 @@ Class TwDownloadGoogleEarth
         Dim tw2 As New IO.StreamWriter(fileName)
         tw2.Write(kmlstring)
         tw2.Close()
-        Process.Start(fileName)
+        OpenDocument(fileName)
         AppActivate("Google Earth")
 
     End Sub

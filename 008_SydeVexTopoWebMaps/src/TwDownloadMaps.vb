@@ -43,7 +43,7 @@ Class TwDownloadMaps
             ' constructor arguments only take effect on that first call. The tile sources below
             ' all share dOSM in the same way.
             If dWMS Is Nothing Then
-                dWMS = New TwDownloadWMS("SRTM Hillshade", "http://129.206.228.72/cached/osm?&", "europe_wms:hs_srtm_europa", EPSG)
+                dWMS = New TwDownloadWMS("SRTM Hillshade", "http://" & My.Settings.OsmWmsAddress & "/cached/osm?&", "europe_wms:hs_srtm_europa", EPSG)
             End If
             dWMS.SetScale(getScale)
             DWidth = dWMS.GetMapWidth()
@@ -53,7 +53,7 @@ Class TwDownloadMaps
         ElseIf mpSource = MapSource.mpsWMSOSM Then
             EPSG = 900913
             If dWMS Is Nothing Then
-                dWMS = New TwDownloadWMS("OpenStreetMap", "http://129.206.228.72/cached/osm?&", "osm_auto:all", EPSG)
+                dWMS = New TwDownloadWMS("OpenStreetMap", "http://" & My.Settings.OsmWmsAddress & "/cached/osm?&", "osm_auto:all", EPSG)
             End If
             dWMS.SetScale(getScale)
             DWidth = dWMS.GetMapWidth()
@@ -117,7 +117,7 @@ Class TwDownloadMaps
             imgFileType = "png"
         ElseIf mpSource = MapSource.mpsFTP Then
             If dFTP Is Nothing Then
-                dFTP = New TwDownloadFTP("ftp://213.16.130.10", "guest", "guest", 57779, 400, 300, "2100")
+                dFTP = New TwDownloadFTP("ftp://" & My.Settings.OrthoFtpAddress, "guest", "guest", My.Settings.OrthoFtpPort, 400, 300, "2100")
             End If
             dFTP.SetScale(getScale)
             DWidth = dFTP.GetMapWidth()
@@ -176,6 +176,7 @@ Class TwDownloadMaps
             ' setting is on.
             Dim tileLayer = AlaCarteTileFactory.Create(New UrlEntry(LayerName, URL), 18, "", proxyxyz)
             Dim dTmp = New TwXyz(tileLayer)
+            dTmp.SetScale(getScale)
             tmpObj = dTmp
             DWidth = dTmp.GetMapWidth()
             DHeight = dTmp.GetMapHeight()
@@ -288,7 +289,7 @@ Class TwDownloadMaps
                     If IntersectToCenter Or (ClosedCadPoly And BPoly.Contains(curPoint, False)) Or ImgPoly.Contains(ImagePoint, False) Then
                         ImgCounter += 1
                         ' Appends the separator to ImagePath itself, so it happens once.
-                        If Not ImagePath.EndsWith("\") Then ImagePath += "\"
+                        If Not ImagePath.EndsWith(IO.Path.DirectorySeparatorChar) Then ImagePath += IO.Path.DirectorySeparatorChar
                         Dim ImgPath As String
                         If OriginalImageName Then
                             ' With the original name, only the folder is passed and the downloader
@@ -383,7 +384,7 @@ Class TwDownloadMaps
         ' The point is first taken to EPSG 4326, and each branch converts it further only where
         ' its service needs that.
         EPSG4326 = TwConv.TransformTo(ImagePoint, TwEPSG, 4326).Copy
-        If Not ImagePath.EndsWith("\") Then ImagePath += "\"
+        If Not ImagePath.EndsWith(IO.Path.DirectorySeparatorChar) Then ImagePath += IO.Path.DirectorySeparatorChar
         If Not OriginalImageName Then
             Dim FTypeS As String
             ' The extension must match what each downloader writes, since it decides the next free
@@ -401,13 +402,13 @@ Class TwDownloadMaps
             ImageFilePath = ImagePath
         End If
         If mpSource = MapSource.mpsWMSOSM Then
-            Dim dWMSosm As New TwDownloadWMS("OpenStreetMap", "http://129.206.228.72/cached/osm?&", "osm_auto:all", 900913)
+            Dim dWMSosm As New TwDownloadWMS("OpenStreetMap", "http://" & My.Settings.OsmWmsAddress & "/cached/osm?&", "osm_auto:all", 900913)
             ' The cached-WMS sources work in EPSG 900913, so the point is converted before the
             ' call.
             EPSG4326 = TwConv.TransformTo(EPSG4326, 4326, 900913)
             bRes = dWMSosm.GetMapImage(doc.Database, EPSG4326, getScale, ImageFilePath, ShowImage, UniformScale, CustomMet, ImageSaveGeoref)
         ElseIf mpSource = MapSource.mpsWMSSRTM Then
-            Dim dWMSsrtm As New TwDownloadWMS("SRTM Hillshade", "http://129.206.228.72/cached/osm?&", "europe_wms:hs_srtm_europa", 900913)
+            Dim dWMSsrtm As New TwDownloadWMS("SRTM Hillshade", "http://" & My.Settings.OsmWmsAddress & "/cached/osm?&", "europe_wms:hs_srtm_europa", 900913)
             EPSG4326 = TwConv.TransformTo(EPSG4326, 4326, 900913)
             bRes = dWMSsrtm.GetMapImage(doc.Database, EPSG4326, getScale, ImageFilePath, ShowImage, UniformScale, CustomMet, ImageSaveGeoref)
         ElseIf mpSource = MapSource.mpsWMS Then
@@ -438,7 +439,7 @@ Class TwDownloadMaps
             Dim dMQA As New TwDownloadSMT("http://oatile1.mqcdn.com/naip/", "png", 11)
             bRes = dMQA.GetMapImage(doc.Database, EPSG4326, getScale, ImageFilePath, ShowImage, UniformScale, CustomMet, ImageSaveGeoref)
         ElseIf mpSource = MapSource.mpsFTP Then
-            Dim dFTP As New TwDownloadFTP("ftp://213.16.130.10", "guest", "guest", 57779, 400, 300, "2100")
+            Dim dFTP As New TwDownloadFTP("ftp://" & My.Settings.OrthoFtpAddress, "guest", "guest", My.Settings.OrthoFtpPort, 400, 300, "2100")
             bRes = dFTP.GetMapImage(doc.Database, EPSG4326, ImageFilePath, ShowImage, UniformScale, CustomMet, ImageSaveGeoref)
         ElseIf mpSource = MapSource.mpsBM Then
             Dim dBM As New TwDownloadBingMaps

@@ -103,7 +103,7 @@ Class TwDownloadSMT
         Dim file As String = smtSource & ZoomScale & "/" & imagPoint3.X.ToString("#0") & "/" & imagPoint3.Y.ToString("#0") & "." & smtImageFormat
 
         Try
-            If ImageFileName.EndsWith("\") Then ImageFileName = ImageFileName & ZoomScale & "_" & imagPoint3.X.ToString("#0") & "_" & imagPoint3.Y.ToString("#0") & "." & smtImageFormat
+            If ImageFileName.EndsWith(IO.Path.DirectorySeparatorChar) Then ImageFileName = ImageFileName & ZoomScale & "_" & imagPoint3.X.ToString("#0") & "_" & imagPoint3.Y.ToString("#0") & "." & smtImageFormat
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
             wc.DownloadFile(file, ImageFileName)
         Catch
@@ -135,7 +135,8 @@ Class TwDownloadSMT
                 My_MapWidth = tile2lon(lon2tilex(pPoint.X, ZoomScale) + (ImageTileWidth / 2), ZoomScale) - tile2lon(lon2tilex(pPoint.X, ZoomScale) - (ImageTileWidth / 2), ZoomScale)
                 My_MapHeight = tile2lat(lat2tiley(pPoint.Y, ZoomScale) - (ImageTileHeight / 2), ZoomScale) - tile2lat(lat2tiley(pPoint.Y, ZoomScale) + (ImageTileHeight / 2), ZoomScale)
 
-                InsertWebMap(ImageFileName, ShowImage, UniformScale, p1, p2, p4)
+                Dim imageId As ObjectId = InsertWebMap(ImageFileName, ShowImage, UniformScale, p1, p2, p4)
+                If ImageSaveGeoref Then ExportTfw(imageId)
 
 
             Catch

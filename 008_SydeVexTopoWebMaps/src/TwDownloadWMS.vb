@@ -181,7 +181,7 @@ Class TwDownloadWMS
                         If Me.UserName = "" And Me.Password = "" Then
                             ebm = Me.Map.GetMap
                         Else
-                            ebm = New MyWmsLayer(laywms.LayerName, Me.Url, Me.UserName, Me.Password, Me.AdditionalData) With {.SRID = laywms.SRID}.GetMap(Me.Map)
+                            ebm = New MyWmsLayer(laywms.LayerName, Me.Url, Me.UserName, Me.Password, Me.AdditionalData) With {.WmsLayer = laywms, .SRID = laywms.SRID}.GetMap(Me.Map)
                         End If
 
                     Catch
@@ -224,7 +224,8 @@ Class TwDownloadWMS
                 imagPoint = TwConv.TransformTo(tPoint, SRID, TwEPSG, CustomMet)
                 Dim p4 As New Point2d(imagPoint.X, imagPoint.Y)
 
-                InsertWebMap(ImageFileName, ShowImage, UniformScale, p1, p2, p4)
+                Dim imageId As ObjectId = InsertWebMap(ImageFileName, ShowImage, UniformScale, p1, p2, p4)
+                If ImageSaveGeoref Then ExportTfw(imageId)
 
 
             Catch

@@ -66,9 +66,7 @@ Friend Class TwXyz
             ' Address bug .... white map image
             InsertMap(db, ImageFileName, ShowImage, UniformScale, ImageSaveGeoref)
 
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            ' Only AutoCAD runtime exceptions become False; any other exception propagates to the
-            ' caller.
+        Catch ex As System.Exception
             Return False
         End Try
         Return True
@@ -92,7 +90,7 @@ Friend Class TwXyz
             bmp.Save(ImageFileName, ImageFormat.Jpeg)
             ' Address bug .... white map image
             InsertMap(db, ImageFileName, ShowImage, UniformScale, ImageSaveGeoref)
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        Catch ex As System.Exception
             Return False
         End Try
         Return True
@@ -142,7 +140,7 @@ Friend Class TwXyz
             getScale *= SCALE_INCREMENT
             Try
                 bmp = CType(_map.GetMap(), Bitmap)
-            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Catch ex As System.Exception
                 Dim message As String = ex.Message
             End Try
         Loop While bmp Is Nothing And getScale < MAX_SCALE_LIMIT
@@ -175,7 +173,8 @@ Friend Class TwXyz
         ' The insertion is committed only if InsertWebMap returns without throwing.
         Using tr As Transaction = db.TransactionManager.StartTransaction()
             ' image
-            InsertWebMap(ImageFileName, ShowImage, UniformScale, pBaseP1, pBaseP2, pBaseP3)
+            Dim imageId As ObjectId = InsertWebMap(ImageFileName, ShowImage, UniformScale, pBaseP1, pBaseP2, pBaseP3)
+            If ImageSaveGeoref Then ExportTfw(imageId)
             tr.Commit()
         End Using
     End Sub

@@ -154,7 +154,7 @@ Public Class frmDownloadMapSettings
                 trans.Solve()
                 TwConv.PolynomialTransform = trans
                 chkCustomMet.Checked = True
-            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Catch ex As System.Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical)
                 chkCustomMet.Checked = False
                 My.Settings.customMetFile = ""
@@ -213,7 +213,7 @@ Public Class frmDownloadMapSettings
 
 
             Next
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        Catch ex As System.Exception
             ' The file is overwritten with a single default entry, so every earlier entry is lost.
             MsgBox("Το αρχείο " & GetCDir() & "\wmslist.txt είναι διεφθαρμένο και θα αρχικοποιηθεί", MsgBoxStyle.Information)
             Using fs = New StreamWriter(GetCDir() & "\wmslist.txt", False)
@@ -282,7 +282,7 @@ Public Class frmDownloadMapSettings
                 WMSServersList.Add(frmWMS.txtName.Text.Trim, New MyWmsLayer(frmWMS.txtName.Text.Trim, frmWMS.txtURL.Text.Trim, frmWMS.txtUserName.Text.Trim, frmWMS.txtPassword.Text.Trim, frmWMS.txtAdditional.Text.Trim))
                 cmbWMS.Items.Add(frmWMS.txtName.Text.Trim)
                 cmbWMS.Text = frmWMS.txtName.Text.Trim
-            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Catch ex As System.Exception
                 MsgBox("Το όνομα της υπηρεσίας πρέπει να είναι μοναδικό", MsgBoxStyle.Information)
             End Try
 
@@ -298,7 +298,7 @@ Public Class frmDownloadMapSettings
             Try
                 ml.Connect()
 
-            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Catch ex As System.Exception
                 MsgBox("Παρουσιάστηκε κάποιο πρόβλημα στη σύνδεση με την υπηρεσία", MsgBoxStyle.Information)
                 Exit Sub
             End Try
@@ -343,7 +343,7 @@ Public Class frmDownloadMapSettings
                     WMSServersList.Add(frmWMS.txtName.Text.Trim, New MyWmsLayer(frmWMS.txtName.Text, frmWMS.txtURL.Text, frmWMS.txtUserName.Text.Trim, frmWMS.txtPassword.Text.Trim, frmWMS.txtAdditional.Text.Trim))
                     cmbWMS.Items.Add(frmWMS.txtName.Text)
                     cmbWMS.Text = frmWMS.txtName.Text
-                Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                Catch ex As System.Exception
                     MsgBox("Το όνομα της υπηρεσίας πρέπει να είναι μοναδικό", MsgBoxStyle.Information)
                 End Try
 
@@ -440,9 +440,8 @@ Public Class frmDownloadMapSettings
         End If
 
 
-        ' This is checked for every source, not only XYZ, so a valid XYZ row must be selected
-        ' before any point or polygon download.
-        If String.IsNullOrEmpty(currentXyzData.Name) Or String.IsNullOrEmpty(currentXyzData.URL) Then
+        ' Only the XYZ source needs a valid XYZ row.
+        If MapSource = SydeVex.TopoWebMaps.MapSource.XYZ AndAlso (currentXyzData Is Nothing OrElse String.IsNullOrEmpty(currentXyzData.Name) Or String.IsNullOrEmpty(currentXyzData.URL)) Then
             MsgBox("Τα στοιχεία της πηγής XYZ που έχετε επιλέξει δεν είναι έγκυρα", MsgBoxStyle.Information)
             Exit Sub
         End If
@@ -464,7 +463,7 @@ Public Class frmDownloadMapSettings
             Exit Sub
         End If
 
-        If String.IsNullOrEmpty(currentXyzData.Name) Or String.IsNullOrEmpty(currentXyzData.URL) Then
+        If MapSource = SydeVex.TopoWebMaps.MapSource.XYZ AndAlso (currentXyzData Is Nothing OrElse String.IsNullOrEmpty(currentXyzData.Name) Or String.IsNullOrEmpty(currentXyzData.URL)) Then
             MsgBox("Τα στοιχεία της πηγής XYZ που έχετε επιλέξει δεν είναι έγκυρα", MsgBoxStyle.Information)
             Exit Sub
         End If
@@ -607,7 +606,7 @@ Public Class frmDownloadMapSettings
                     TwConv.PolynomialTransform = trans
                     My.Settings.customMetFile = OpenFileDialog1.FileName
                     UpdateCustomMetLabel()
-                Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                Catch ex As System.Exception
                     MsgBox(ex.Message, MsgBoxStyle.Exclamation)
                     chkCustomMet.Checked = False
                 End Try
@@ -697,7 +696,7 @@ Public Class frmDownloadMapSettings
         Dim sep As String = vbLf
         Dim txt = String.Join(sep, lstOfxyzData.Where(Function(x) x IsNot Nothing AndAlso (Not String.IsNullOrEmpty(x.Name) And Not String.IsNullOrEmpty(x.URL) AndAlso Not x.Name.Contains(";") AndAlso Not x.URL.Contains(";"))).Select(Function(x) x.Name & ";" & x.URL))
         System.IO.File.WriteAllText(currentfile, txt)
-        My.Settings.currentXyz = currentXyzData.Name
+        If currentXyzData IsNot Nothing Then My.Settings.currentXyz = currentXyzData.Name
         Return True
 
     End Function

@@ -122,7 +122,7 @@ Public Class frmTansform
                 OK_Button.Enabled = False
             End If
 
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        Catch ex As System.Exception
         End Try
     End Sub
 
@@ -182,7 +182,7 @@ Public Class frmTansform
                 Try
                     modAssist.TwEPSG = sProp(0)
                     If sProp.Length > 1 Then epsg = sProp(1)
-                Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                Catch ex As System.Exception
                     MsgBox("Η μορφή του αρχείου δεν αναγνωρίζεται", MsgBoxStyle.Exclamation, "TopoWebMaps")
                 End Try
 
@@ -215,7 +215,7 @@ Public Class frmTansform
                 ' value outside the range leaves the current degree.
                 If CDec(epsg) <= udGrade.Maximum And CDec(epsg) >= udGrade.Minimum Then udGrade.Value = CDec(epsg)
 
-            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Catch ex As System.Exception
                 MsgBox("Η μορφή του αρχείου δεν αναγνωρίζεται", MsgBoxStyle.Exclamation, "TopoWebMaps")
             End Try
         End If
@@ -238,7 +238,7 @@ Public Class frmTansform
                     End If
                 Next
                 sw.Close()
-            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Catch ex As System.Exception
                 MsgBox("Η μορφή του αρχείου δεν αναγνωρίζεται", MsgBoxStyle.Exclamation, "TopoWebMaps")
             End Try
         End If

@@ -144,7 +144,7 @@ Public Class gdalConverter
             l = "pgw"
         ElseIf OutFileName.ToLower.EndsWith("ecw") Then
             k = "ECW"
-            l = "ecw"
+            l = "eww"
         ElseIf OutFileName.ToLower.EndsWith("tif") Then
             k = "GTiff"
             l = "tfw"

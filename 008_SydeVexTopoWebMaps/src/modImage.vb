@@ -156,9 +156,10 @@ Public Class TwImageUtils
             Dim imgSource As TwImage
 
             Try
-                ' Only AutoCAD exceptions become a memory result; any other exception propagates.
+                ' Any failure to open the image (GDI+ runs out of memory on large ones) becomes a
+                ' memory result.
                 imgSource = New TwImage(img)
-            Catch ax As Autodesk.AutoCAD.Runtime.Exception
+            Catch ax As System.Exception
                 Return New TwImageProcessResult With {
                     .Status = ImageProcessResultEnum.ResultCannotAlocateMemory
                 }
@@ -167,7 +168,7 @@ Public Class TwImageUtils
             imgSource.Picture.LockBits()
             pf = imgSource.Picture.PixelFormat
 
-            If pf = 8 Then
+            If pf = PixelFormat.Format8bppIndexed Then
                 pal = imgSource.Picture.Palette
             End If
 
@@ -209,10 +210,10 @@ Public Class TwImageUtils
                 dest = New TwLockBitmap(destimagewidth, destImageheight, pf)
                 dest.LockBits()
 
-                If pf = 8 Then
+                If pf = PixelFormat.Format8bppIndexed Then
                     dest.Palette = pal
                 End If
-            Catch ax As Autodesk.AutoCAD.Runtime.Exception
+            Catch ax As System.Exception
                 Return New TwImageProcessResult With {
                     .Status = ImageProcessResultEnum.ResultCannotAlocateMemory
                 }
@@ -264,6 +265,88 @@ Public Class TwImageUtils
                 .ObjectId = resultId,
                 .Status = ImageProcessResultEnum.ResultOk
             }
+        End Using
+    End Function
+    ''' <summary>
+    ''' Joins the images into one north-up image over their combined extents, at the finest pixel
+    ''' size among them. Each output pixel is taken, by nearest neighbour, from the first image in
+    ''' list order (OrderId) whose outline holds it; pixels no image covers stay blank. The images
+    ''' must share one pixel format. The result is saved with its world file and inserted.
+    ''' </summary>
+    Function Mosaic(images As List(Of RasterImage), newImageName As String, method As InterpolationMethod) As TwImageProcessResult
+        Dim db As Database = HostApplicationServices.WorkingDatabase
+        Using trans As Transaction = db.TransactionManager.StartTransaction()
+            Dim sources As New List(Of TwImage)
+            Try
+                For i As Integer = 0 To images.Count - 1
+                    Dim t As New TwImage(images(i)) With {.OrderId = i}
+                    sources.Add(t)
+                    t.Picture.LockBits()
+                Next
+            Catch ex As OutOfMemoryException
+                sources.ForEach(Sub(t) t.Picture.Dispose())
+                Return New TwImageProcessResult With {.Status = ImageProcessResultEnum.ResultCannotAlocateMemory}
+            End Try
+            Dim pf As PixelFormat = sources(0).Picture.PixelFormat
+            If sources.Any(Function(t) t.Picture.PixelFormat <> pf) Then
+                sources.ForEach(Sub(t) t.Picture.Dispose())
+                Return New TwImageProcessResult With {.Status = ImageProcessResultEnum.ResultDifferentDepths}
+            End If
+
+            Dim minX As Double = sources.Min(Function(t) t.MBB.MinPoint.X), minY As Double = sources.Min(Function(t) t.MBB.MinPoint.Y)
+            Dim maxX As Double = sources.Max(Function(t) t.MBB.MaxPoint.X), maxY As Double = sources.Max(Function(t) t.MBB.MaxPoint.Y)
+            Dim ps As Double = sources.Min(Function(t) t.PixelSize)
+            Dim destWidth As Integer = Math.Ceiling((maxX - minX) / ps)
+            Dim destHeight As Integer = Math.Ceiling((maxY - minY) / ps)
+            maxX = minX + destWidth * ps
+            minY = maxY - destHeight * ps
+
+            Dim dest As TwLockBitmap
+            Try
+                dest = New TwLockBitmap(destWidth, destHeight, pf)
+                If (pf And PixelFormat.Indexed) <> 0 Then dest.Palette = sources(0).Picture.Palette
+                dest.LockBits()
+            Catch ex As System.Exception When TypeOf ex Is OutOfMemoryException Or TypeOf ex Is ArgumentException
+                sources.ForEach(Sub(t) t.Picture.Dispose())
+                Return New TwImageProcessResult With {.Status = ImageProcessResultEnum.ResultCannotAlocateMemory}
+            End Try
+
+            Dim pm As New Autodesk.AutoCAD.Runtime.ProgressMeter
+            pm.Start("Συνενώνω ...")
+            pm.SetLimit(destWidth)
+            For i As Integer = 0 To destWidth - 1
+                pm.MeterProgress()
+                For j As Integer = 0 To destHeight - 1
+                    Dim p As New Point3d(minX + ps * (i + 0.5), maxY - ps * (j + 0.5), 0)
+                    For Each src In sources
+                        If Not src.Contains(p) Then Continue For
+                        Dim q As Point3d = p.TransformBy(src.ModelToPixelTransorm)
+                        Dim x As Integer = Math.Round(q.X), y As Integer = Math.Round(q.Y)
+                        If x < 0 Or y < 0 Or x >= src.Picture.Width Or y >= src.Picture.Height Then Continue For
+                        If pf = PixelFormat.Format1bppIndexed Then
+                            dest.SetPixel(i, j, src.Picture.GetBitPixel(x, y))
+                        Else
+                            dest.SetPixel(i, j, src.Picture.GetPixel(x, y))
+                        End If
+                        Exit For
+                    Next
+                Next
+            Next
+            pm.Stop()
+
+            dest.UnlockBits()
+            dest.SaveAs(newImageName)
+            dest.Dispose()
+            sources.ForEach(Sub(t) t.Picture.Dispose())
+            Dim wext As String = WorldFileExtension(IO.Path.GetExtension(newImageName))
+            If wext IsNot Nothing Then
+                Dim inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+                IO.File.WriteAllLines(IO.Path.ChangeExtension(newImageName, wext), New String() {ps.ToString("R", inv), "0", "0", (-ps).ToString("R", inv), (minX + ps / 2).ToString("R", inv), (maxY - ps / 2).ToString("R", inv)})
+            End If
+
+            Dim resultId As ObjectId = InsertWebMap(newImageName, True, True, New Point2d(minX, minY), New Point2d(minX, maxY), New Point2d(maxX, minY))
+            trans.Commit()
+            Return New TwImageProcessResult With {.ObjectId = resultId, .Status = ImageProcessResultEnum.ResultOk}
         End Using
     End Function
 End Class

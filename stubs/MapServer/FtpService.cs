@@ -19,9 +19,11 @@ namespace MapServer
 
         private FtpService(string dir)
         {
-            _files = new HashSet<string>(File.ReadAllLines(Path.Combine(dir, "orthophotos.txt"))
+            // A data folder without the list serves an empty archive.
+            var list = Path.Combine(dir, "orthophotos.txt");
+            _files = new HashSet<string>((File.Exists(list) ? File.ReadAllLines(list) : new string[0])
                 .Select(l => l.Trim()).Where(l => l.StartsWith("/")), StringComparer.Ordinal);
-            _image = File.ReadAllBytes(Path.Combine(dir, "orthophoto.jp2"));
+            _image = _files.Count == 0 ? new byte[0] : File.ReadAllBytes(Path.Combine(dir, "orthophoto.jp2"));
         }
 
         /// <summary>Starts listening on 127.0.0.1:port in the background.</summary>

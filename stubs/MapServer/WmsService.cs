@@ -30,7 +30,9 @@ namespace MapServer
         public WmsService(string dir)
         {
             _dir = dir;
-            foreach (var line in File.ReadAllLines(System.IO.Path.Combine(dir, "servers.txt")))
+            var list = System.IO.Path.Combine(dir, "servers.txt");
+            // A data folder without the list serves no WMS.
+            foreach (var line in File.Exists(list) ? File.ReadAllLines(list) : new string[0])
             {
                 if (line.Trim() == "" || line.StartsWith("#")) continue;
                 var f = line.Split(';');

@@ -259,9 +259,10 @@ Partial Public Class TwCoordConvert
     ''' <param name="EPSGorFX">Το EPSG Id του συστήματος προβολής.</param>
     Public Function SuggestZonh(ByVal p As TwPoint, Optional ByVal EPSGorFX As String = "2100") As String
         If EPSGorFX <> "4120" Then 'Αν είναι σε κάποια άλλη προβολή που αφορά την Ελλάδα τότε μετατρέπω στην ΕΓΣΑ για να είμαι ακριβής
-            ' Every input except 4120 is converted to 4815 before the zone lookup, including the
-            ' default 2100. 4815 must be present in ReferenceSystems.
-            p = TransformTo(p, EPSGorFX, 4815).Copy
+            ' Every input except 4120 is converted to 4120 (old Greek, Greenwich longitudes) before
+            ' the zone lookup, which compares the longitude with BesselL0 ± 1.5, including the
+            ' default 2100.
+            p = TransformTo(p, EPSGorFX, 4120).Copy
         End If
         Return MyBesselTransform.CurrentZonh(p).Id
     End Function

@@ -156,6 +156,8 @@ Public Class TopoWebMaps
             Next
             Dim ptIns As PromptPointResult = ed.GetPoint(vbLf & "Επιλέξτε το σημείο εισαγωγής του πίνακα  ")
             If ptIns.Status <> PromptStatus.OK Then
+                SetCurrentLayer(aLayer)
+                SetCurrentStyle(aStyle)
                 Exit Sub
             End If
             Dim TheStartPoint As New TwPoint(ptIns.Value)
@@ -1020,7 +1022,7 @@ Public Class TopoWebMaps
 
         pathname = Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "..\\", "Help", myfilename)
         If System.IO.File.Exists(pathname) = True Then
-            Process.Start(pathname)
+            OpenDocument(pathname)
             Exit Sub
         End If
         MessageBox.Show("Το αρχείο δεν βρήθηκε", myfilename, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -1172,7 +1174,7 @@ Public Class TopoWebMaps
         ' The DXF start filter takes a comma-separated list of entity names, and each enabled
         ' group adds its names.
         If My.Settings.kmlOutCurve Then
-            ObjectTypes = "LWPOLYLINE,POLYLINE,LINE,SPLINE,ARC,CIRCLE"
+            ObjectTypes = "LWPOLYLINE,POLYLINE,LINE,SPLINE,ARC,CIRCLE,"
         End If
         If My.Settings.kmlOutBlock Then
             ObjectTypes = ObjectTypes & "INSERT,"
@@ -1184,7 +1186,7 @@ Public Class TopoWebMaps
             ObjectTypes = ObjectTypes & "TEXT,MTEXT,"
         End If
         If ObjectTypes <> "" Then
-            ObjectTypes.Remove(ObjectTypes.Length - 2)
+            ObjectTypes = ObjectTypes.Remove(ObjectTypes.Length - 1)
         End If
         Dim filList(0) As TypedValue
         filList(0) = New TypedValue(CType(DxfCode.Start, System.Int16), ObjectTypes)
@@ -1220,7 +1222,7 @@ Public Class TopoWebMaps
             Try
                 If MsgBox("Θέλετε να δείτε το αρχείο που δημιουργήθηκε;", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo, MsgBoxStyle)) = MsgBoxResult.Yes Then
                     Try
-                        Process.Start(savedlg.FileName)
+                        OpenDocument(savedlg.FileName)
                     Catch
                         ed.WriteMessage(vbLf & "Το άνοιγμα του αρχείου δεν μπορεί να πραγματοποιηθεί. Ελέγξτε ότι έχετε εγκαταστήσει το κατάλληλο πρόγραμμα διαχείρισης (π.χ. Google Earth) και ότι τα kml / kmz αρχεία στις επιλογές φακέλων είναι συνδεδεμένα με αυτό")
                     End Try
@@ -1686,7 +1688,7 @@ Public Class TopoWebMaps
         Try
             ' The clipboard is tried first. If it holds no URL that can be parsed, the user is
             ' asked to paste one.
-            GetUrlPointAndZoom(UrlText, P1, GetViewZoom)
+            GetUrlPointAndZoom(UrlText, P1, ExtractedZoom)
 
         Catch ex As System.Exception
 
@@ -1727,8 +1729,9 @@ Public Class TopoWebMaps
         pt1.Y = P1.Y - ViewSize / 15
         pt2.X = P1.X
         pt2.Y = P1.Y + ViewSize / 15
-        ' The marker drawn runs horizontally through P1, ViewSize / 15 to each side, about 326
-        ' units at zoom 15.
+        GrDraw(pt1.Coordinates, pt2.Coordinates, 2, 0)
+        ' The marker is a cross through P1, ViewSize / 15 to each side, about 326 units at zoom
+        ' 15: the vertical arm above, the horizontal one below.
         pt1.X = P1.X - ViewSize / 15
         pt1.Y = P1.Y
         pt2.X = P1.X + ViewSize / 15
@@ -1797,9 +1800,9 @@ Public Class TopoWebMaps
                 TypeLetter = "o"
         End Select
         If My.Settings.SetPin Then
-            Process.Start("http://maps.bing.com/?cp=" & TheSourcePoint.Y & "~" & TheSourcePoint.X & "&lvl=" & MapZoom & "&style=" & TypeLetter & "&rtp=pos." & TheSourcePoint.Y & "_" & TheSourcePoint.X)
+            OpenDocument("http://maps.bing.com/?cp=" & TheSourcePoint.Y & "~" & TheSourcePoint.X & "&lvl=" & MapZoom & "&style=" & TypeLetter & "&rtp=pos." & TheSourcePoint.Y & "_" & TheSourcePoint.X)
         Else
-            Process.Start("http://maps.bing.com/?cp=" & TheSourcePoint.Y & "~" & TheSourcePoint.X & "&lvl=" & MapZoom & "&style=" & TypeLetter)
+            OpenDocument("http://maps.bing.com/?cp=" & TheSourcePoint.Y & "~" & TheSourcePoint.X & "&lvl=" & MapZoom & "&style=" & TypeLetter)
         End If
 
         My.Settings.Save()
@@ -1843,7 +1846,7 @@ Public Class TopoWebMaps
             TheSourcePoint = TwConv.TransformTo(TheSourcePoint, TwEPSG, 4326)
 
             ' The path takes X (longitude) before Y (latitude).
-            Process.Start(String.Format("http://gis.epoleodomia.gov.gr/v11/#/{0}/{1}/{2}", TheSourcePoint.X, TheSourcePoint.Y, MapZoom))
+            OpenDocument(String.Format("http://gis.epoleodomia.gov.gr/v11/#/{0}/{1}/{2}", TheSourcePoint.X, TheSourcePoint.Y, MapZoom))
 
         End If
     End Sub
@@ -1875,7 +1878,7 @@ Public Class TopoWebMaps
                         Exit Sub
                 End Select
             End While
-            If MapZoom > 15 And My.Settings.GoogleStyle = "t" Then
+            If MapZoom > 15 And My.Settings.GoogleStyle = "Terrain" Then
                 MapZoom = 15
             End If
             TheSourcePoint = TwConv.TransformTo(TheSourcePoint, TwEPSG, 4326)
@@ -1890,9 +1893,9 @@ Public Class TopoWebMaps
             End Select
             ' With SetPin, q= places a marker at the point; otherwise ll= only centers the map.
             If My.Settings.SetPin Then
-                Process.Start("http://maps.google.com/?q=" & TheSourcePoint.Y & "," & TheSourcePoint.X & "&t=" & TypeLetter & "&z=" & MapZoom)
+                OpenDocument("http://maps.google.com/?q=" & TheSourcePoint.Y & "," & TheSourcePoint.X & "&t=" & TypeLetter & "&z=" & MapZoom)
             Else
-                Process.Start("http://maps.google.com/?ll=" & TheSourcePoint.Y & "," & TheSourcePoint.X & "&t=" & TypeLetter & "&z=" & MapZoom)
+                OpenDocument("http://maps.google.com/?ll=" & TheSourcePoint.Y & "," & TheSourcePoint.X & "&t=" & TypeLetter & "&z=" & MapZoom)
             End If
             My.Settings.Save()
         End If
@@ -1940,7 +1943,7 @@ Public Class TopoWebMaps
         If MapZoom > 20 Then
             MapZoom = 20
         End If
-        Process.Start("http://maps.yahoo.com/#lat=" & TheSourcePoint.Y & "&lon=" & TheSourcePoint.X & "&zoom=" & MapZoom & "&mvt=" & tp & "&trf=0")
+        OpenDocument("http://maps.yahoo.com/#lat=" & TheSourcePoint.Y & "&lon=" & TheSourcePoint.X & "&zoom=" & MapZoom & "&mvt=" & tp & "&trf=0")
         My.Settings.Save()
     End Sub
 
@@ -1971,7 +1974,7 @@ Public Class TopoWebMaps
         End While
 
         TheSourcePoint = TwConv.TransformTo(TheSourcePoint, TwEPSG, 4326)
-        Process.Start("http://www.wikimapia.org/#lat=" & TheSourcePoint.Y & "&lon=" & TheSourcePoint.X & "&z=" & MapZoom & "&l=14&m=b")
+        OpenDocument("http://www.wikimapia.org/#lat=" & TheSourcePoint.Y & "&lon=" & TheSourcePoint.X & "&z=" & MapZoom & "&l=14&m=b")
 
     End Sub
 
@@ -2166,7 +2169,8 @@ Public Class TopoWebMaps
             ' extension. GDAL writes the world file beside it with the same name and .tfw
             ' (TFW=YES).
             Dim tmpwld As String = Path.ChangeExtension(tmpfile, "tfw")
-            Dim GeoProcess As New ExternalProcessDriver.GeoProcessCommunicator
+            ' Through a message file: named memory-mapped files do not reach another process under Mono.
+            Dim GeoProcess As New ExternalProcessDriver.GeoProcessCommunicatiorByFile
 
             Dim pathn As String = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
             Dim TheProcessDriver As String
@@ -2188,7 +2192,7 @@ Public Class TopoWebMaps
             End If
 
             If File.Exists(savedlg.FileName) Then File.Delete(savedlg.FileName)
-            Dim fext As String = Path.GetExtension(savedlg.FileName)
+            Dim fext As String = Path.GetExtension(savedlg.FileName).ToLower
 
             ' A .tif result is moved as it is; other formats are re-encoded through
             ' System.Drawing.

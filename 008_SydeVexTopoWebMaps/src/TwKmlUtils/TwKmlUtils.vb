@@ -41,9 +41,9 @@ Namespace TwKmlUtils
 
             Dim XRoot As New XElement("Document")
 
-            ' The document name is the text between the last backslash and the last dot, so
+            ' The document name is the file name without folder and extension, so
             ' "C:\maps\site.kmz" gives "site".
-            XRoot.Add(New XElement("name", FileName.Substring(FileName.LastIndexOf("\") + 1, FileName.LastIndexOf(".") - FileName.LastIndexOf("\") - 1)))
+            XRoot.Add(New XElement("name", Path.GetFileNameWithoutExtension(FileName)))
 
             Dim XDoc As XDocument
 
@@ -200,12 +200,11 @@ Namespace TwKmlUtils
                         For Each zEntry As ZipEntry In ZFile
                             Dim targetPath As String = Path.GetFullPath(Path.Combine(tempDir, zEntry.FileName))
                             ' An entry whose name resolves outside the temp folder, for example
-                            ' through "..", is skipped before extraction. The reader is reassigned
-                            ' for each entry, so the text read below comes from the last entry
-                            ' that passed this check.
+                            ' through "..", is skipped before extraction. The text read below comes
+                            ' from the first .kml entry (doc.kml); the other entries are its images.
                             If Not targetPath.StartsWith(tempPrefix, StringComparison.OrdinalIgnoreCase) Then Continue For
                             zEntry.Extract(tempDir, ExtractExistingFileAction.OverwriteSilently)
-                            DataReader = New StreamReader(targetPath)
+                            If DataReader Is Nothing AndAlso targetPath.ToLower.EndsWith(".kml") Then DataReader = New StreamReader(targetPath)
                         Next
                     End Using
                 End If

@@ -68,16 +68,24 @@ namespace AcadHost
             }
         }
 
+        /// <summary>Clicks the button. A timer does not tick again while its own tick runs (Mono), so a
+        /// dialog the click opens is answered through a timer of its own.</summary>
         private static void Click(Form form, Button button)
         {
-            button.PerformClick();
-            Application.DoEvents();
+            using (var nested = new Timer { Interval = 150 })
+            {
+                nested.Tick += (s, e) => Drive();
+                nested.Start();
+                button.PerformClick();
+                Application.DoEvents();
+                nested.Stop();
+            }
         }
 
         private static void Close(Form form, DialogResult result)
         {
             var cancel = form.CancelButton as Button;
-            if (result == DialogResult.Cancel && cancel != null) cancel.PerformClick();
+            if (result == DialogResult.Cancel && cancel != null) Click(form, cancel);
             if (!form.IsDisposed && form.Visible) form.DialogResult = result;
         }
 
@@ -112,7 +120,7 @@ namespace AcadHost
                 var v = Value(c);
                 if (v != null) sb.Append("\n  " + v);
             }
-            sb.Append("\n  buttons: " + string.Join(" | ", Buttons(form).Select(b => Plain(b.Text) + (form.AcceptButton == b ? " (default)" : ""))));
+            sb.Append("\n  buttons: " + string.Join(" | ", Buttons(form).Select(b => (Plain(b.Text) != "" ? Plain(b.Text) : b.Name) + (form.AcceptButton == b ? " (default)" : ""))));
             return sb.ToString();
         }
 
