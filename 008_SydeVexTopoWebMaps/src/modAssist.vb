@@ -192,7 +192,7 @@ Public Module modAssist
     End Function
 
     Public Function Distance(a As TwPoint, b As TwPoint) As Double
-        Return Math.Sqrt((a.X - b.X) ^ 2 + (a.Y - b.Y) ^ 2)
+        Return a.Distance(b)
     End Function
 
     ''' <summary>The point where two segments meet (ends included), or Nothing.</summary>
@@ -253,9 +253,8 @@ Public Module modAssist
 
     ''' <summary>Whether the point, read in the given system, falls in Greece.</summary>
     Public Function CheckPointInGreece(p As TwPoint, epsg As String) As Boolean
-        If TwConv Is Nothing Then TwConv = New CoordConvert.TwCoordConvert
         Try
-            Dim g As TwPoint = TwConv.TransformTo(p, epsg, "4326")
+            Dim g As TwPoint = TransformTo(p, epsg, "4326")
             Return g.X >= GreeceMinLon And g.X <= GreeceMaxLon And g.Y >= GreeceMinLat And g.Y <= GreeceMaxLat
         Catch ex As Exception
             Return False
@@ -469,14 +468,14 @@ Public Module modAssist
         Dim lat, lon As String
         Dim z As String = Nothing
         Dim m As Match = Regex.Match(url, "@" & num & "," & num & ",(\d+(?:\.\d+)?)z")
+        Dim osm As Match = Regex.Match(url, "#map=(\d+)/" & num & "/" & num)
+        Dim poleo As Match = Regex.Match(url, "#/" & num & "/" & num & "/(\d+)")
         If m.Success Then
             lat = m.Groups(1).Value : lon = m.Groups(2).Value : z = m.Groups(3).Value
-        ElseIf Regex.IsMatch(url, "#map=(\d+)/" & num & "/" & num) Then
-            m = Regex.Match(url, "#map=(\d+)/" & num & "/" & num)
-            z = m.Groups(1).Value : lat = m.Groups(2).Value : lon = m.Groups(3).Value
-        ElseIf Regex.IsMatch(url, "#/" & num & "/" & num & "/(\d+)") Then
-            m = Regex.Match(url, "#/" & num & "/" & num & "/(\d+)")
-            lon = m.Groups(1).Value : lat = m.Groups(2).Value : z = m.Groups(3).Value
+        ElseIf osm.Success Then
+            z = osm.Groups(1).Value : lat = osm.Groups(2).Value : lon = osm.Groups(3).Value
+        ElseIf poleo.Success Then
+            lon = poleo.Groups(1).Value : lat = poleo.Groups(2).Value : z = poleo.Groups(3).Value
         Else
             Dim pair As Match = Regex.Match(url, "[?&#](?:cp|ll|q|center)=" & num & "(?:~|,|%2C)" & num, RegexOptions.IgnoreCase)
             Dim la As Match = Regex.Match(url, "[?&#]lat=" & num, RegexOptions.IgnoreCase)
@@ -594,11 +593,7 @@ Public Module modAssist
         Dim A As Double = w(0), D As Double = w(1), B As Double = w(2), E As Double = w(3)
         Dim ulx As Double = w(4) - A / 2 - B / 2, uly As Double = w(5) - D / 2 - E / 2
         Dim llx As Double = ulx + B * height, lly As Double = uly + E * height
-        Using tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
-            Dim id As ObjectId = InsertWebMap(fileName, showImage, False, New Point2d(llx, lly), New Point2d(ulx, uly), New Point2d(llx + A * width, lly + D * width))
-            tr.Commit()
-            Return id
-        End Using
+        Return InsertWebMap(fileName, showImage, False, New Point2d(llx, lly), New Point2d(ulx, uly), New Point2d(llx + A * width, lly + D * width))
     End Function
 
     ''' <summary>

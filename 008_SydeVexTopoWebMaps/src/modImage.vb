@@ -271,7 +271,7 @@ Public Class TwImageUtils
     ''' Joins the images into one north-up image over their combined extents, at the finest pixel
     ''' size among them. Each output pixel is taken, by nearest neighbour, from the first image in
     ''' list order (OrderId) whose outline holds it; pixels no image covers stay blank. The images
-    ''' must share one pixel format. The result is saved with its world file and inserted.
+    ''' must share one pixel format. The result is saved, inserted, and given its world file.
     ''' </summary>
     Function Mosaic(images As List(Of RasterImage), newImageName As String, method As InterpolationMethod) As TwImageProcessResult
         Dim db As Database = HostApplicationServices.WorkingDatabase
@@ -338,13 +338,9 @@ Public Class TwImageUtils
             dest.SaveAs(newImageName)
             dest.Dispose()
             sources.ForEach(Sub(t) t.Picture.Dispose())
-            Dim wext As String = WorldFileExtension(IO.Path.GetExtension(newImageName))
-            If wext IsNot Nothing Then
-                Dim inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
-                IO.File.WriteAllLines(IO.Path.ChangeExtension(newImageName, wext), New String() {ps.ToString("R", inv), "0", "0", (-ps).ToString("R", inv), (minX + ps / 2).ToString("R", inv), (maxY - ps / 2).ToString("R", inv)})
-            End If
 
             Dim resultId As ObjectId = InsertWebMap(newImageName, True, True, New Point2d(minX, minY), New Point2d(minX, maxY), New Point2d(maxX, minY))
+            ExportTfw(resultId)
             trans.Commit()
             Return New TwImageProcessResult With {.ObjectId = resultId, .Status = ImageProcessResultEnum.ResultOk}
         End Using
