@@ -72,9 +72,10 @@ namespace Sydevex.Maps.Extensions
         {
             var result = new List<LineString>();
             var li = new RobustLineIntersector();
+            var allOthers = others.SelectMany(g => g.Explode<LineString>()).ToList();
             foreach (var line in lines.SelectMany(g => g.Explode<LineString>()))
             {
-                var otherLines = others.SelectMany(g => g.Explode<LineString>())
+                var otherLines = allOthers
                     .Where(o => o != line && o.EnvelopeInternal.Distance(line.EnvelopeInternal) <= tolerance).ToList();
                 var pm = line.Factory.PrecisionModel;
                 var c = line.Coordinates;
