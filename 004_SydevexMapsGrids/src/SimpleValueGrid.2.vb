@@ -49,17 +49,21 @@ Partial Public Class SimpleValueGrid
     ' to a fine grid before joining.
     Dim factory As New GeometryFactory(New PrecisionModel(1000000.0 / Me.cellSize))
     Dim merger As New LineMerger()
+    Dim seen As New HashSet(Of (Coordinate, Coordinate))
     For r = 0 To Me.nrows - 2
       For c = 0 To Me.ncols - 2
         Dim tris = {New Integer() {r, c, r, c + 1, r + 1, c + 1}, New Integer() {r, c, r + 1, c + 1, r + 1, c}}
         For Each t In tris
           Dim seg = Intersect({xx(t(1)), xx(t(3)), xx(t(5))}, {yy(t(0)), yy(t(2)), yy(t(4))},
                               {z(t(0), t(1)), z(t(2), t(3)), z(t(4), t(5))}, zlevel)
-          If seg Is Nothing Then Continue For
+          ' A triangle that a level only touches at a vertex's value gives an empty array.
+          If seg Is Nothing OrElse seg.Length < 2 Then Continue For
           For Each p In seg
             factory.PrecisionModel.MakePrecise(p)
           Next
           If seg(0).Equals2D(seg(1)) Then Continue For
+          ' An edge lying on the level comes from both its triangles where both dip below it.
+          If Not seen.Add(If(seg(0).CompareTo(seg(1)) < 0, (seg(0), seg(1)), (seg(1), seg(0)))) Then Continue For
           merger.Add(factory.CreateLineString(seg))
         Next
       Next

@@ -426,9 +426,9 @@ Partial Public Class SimpleValueGrid
         'level > 0 for first bw set, < 0 for second bw set.
         proceed = True
         Dim dzz As Double = (zlevel - zz(jj)) / dz
-        ' dzz is the fraction along the edge from vertex jj. A value of zero means the crossing
-        ' is at vertex jj itself, so it is not added again here.
-        If dzz > 0 Then ' add the 0 to 1 point.
+        ' dzz is the fraction along the edge from vertex jj. Zero means the crossing is at vertex
+        ' jj itself; no other edge adds it, so it is added here too.
+        If dzz >= 0 Then ' add the 0 to 1 point.
           Dim dx As Double = xx(ii) - xx(jj)
           Dim dy As Double = yy(ii) - yy(jj)
           coordinateInterpolation = New CoordinateZ With {.X = xx(jj) + (dzz * dx), .Y = yy(jj) + (dzz * dy), .Z = zlevel}

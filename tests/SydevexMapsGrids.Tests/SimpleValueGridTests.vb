@@ -136,6 +136,37 @@ Public Class SimpleValueGridTests
       Assert.Equal(35.0, l.Coordinates.Max(Function(p) p.Y), 6)
       Assert.All(l.Coordinates, Sub(p) Assert.Equal(p.X, p.Z, 6))
     Next
+    ' A level equal to cell values (15, 25, ...): the line runs through the cell centres at x = 25.
+    Dim through = g.GetContours({25.0}, ContourCalculationNoDataBehavior.Skip).Single()
+    Assert.Single(through)
+    Assert.Equal(New Double() {5, 15, 25, 35}, through(0).Coordinates.Select(Function(p) p.Y).OrderBy(Function(y) y).ToArray())
+    Assert.All(through(0).Coordinates, Sub(p) Assert.Equal(25.0, p.X, 6))
+    ' A ridge at the level: both triangles beside it give the same segments, which count once.
+    For r = 0 To 3
+      For c = 0 To 5
+        g.values(r, c) = 25 - Math.Abs(g.GetCoords(r, c).X - 25)
+      Next
+    Next
+    Dim ridge = g.GetContours({25.0}, ContourCalculationNoDataBehavior.Skip).Single()
+    Assert.Single(ridge)
+    Assert.Equal(4, ridge(0).NumPoints)
+    Assert.All(ridge(0).Coordinates, Sub(p) Assert.Equal(25.0, p.X, 6))
+
+    ' Whole numbers 0..40 falling by 10 a cell from the middle: each level is a diamond of
+    ' |x - 25| + |y - 25| = 40 - level, through cell centres. By interval 10 there is no line at the
+    ' minimum 0 nor at the single top cell 40; the ring at 10 is cut into four by the grid's corners.
+    Dim hill = SimpleValueGrid.FromFile(New StringReader(
+      "ncols 5" & vbLf & "nrows 5" & vbLf & "xllcorner 0" & vbLf & "yllcorner 0" & vbLf & "cellsize 10" & vbLf &
+      "0 10 20 10 0" & vbLf & "10 20 30 20 10" & vbLf & "20 30 40 30 20" & vbLf & "10 20 30 20 10" & vbLf & "0 10 20 10 0" & vbLf))
+    Dim all = hill.GetContours(10, ContourCalculationNoDataBehavior.Skip)
+    Assert.Equal(New Double() {10, 10, 10, 10, 20, 30}, all.Select(Function(l) l.Coordinates(0).Z).OrderBy(Function(z) z).ToArray())
+    For Each l In all
+      Assert.All(l.Coordinates, Sub(p) Assert.Equal(40 - p.Z, Math.Abs(p.X - 25) + Math.Abs(p.Y - 25), 6))
+      Assert.Equal(l.Coordinates(0).Z <> 10, CType(l, LineString).IsClosed)
+    Next
+    Dim twenty = hill.GetContours({20.0}, ContourCalculationNoDataBehavior.Skip).Single()
+    Assert.Equal(New Envelope(5, 45, 5, 45), twenty.Single().EnvelopeInternal)
+    Assert.Equal(2 * 20 * 20, hill.GetContourPolygon(20, ContourCalculationNoDataBehavior.Skip).Single().Area, 6)
   End Sub
 
   <Fact>
