@@ -1,6 +1,7 @@
-// Stands in for the slippy-map tile servers (OpenStreetMap, OpenCycleMap, MapQuest, XYZ templates): any
-// request whose path ends in /z/x/y.png (or .jpg/.jpeg), or that carries x, y and z in its query, gets a
-// plain 256 x 256 tile of that format naming its z/x/y.
+// Stands in for the slippy-map tile servers (OpenStreetMap, OpenCycleMap, MapQuest, XYZ templates, Bing): any
+// request whose path ends in /z/x/y.png (or .jpg/.jpeg), or in a Bing tile name (a letter and the quadkey,
+// /a120.jpeg: one digit 0-3 per level, the column bit plus twice the row bit), or that carries x, y and z in
+// its query, gets a plain 256 x 256 tile of that format naming its z/x/y.
 using System;
 using System.Net;
 using System.Text.RegularExpressions;
@@ -10,6 +11,7 @@ namespace MapServer
     public class TileService : IHttpService
     {
         private static readonly Regex PathTile = new Regex(@"/(\d+)/(\d+)/(\d+)\.(png|jpe?g)$", RegexOptions.IgnoreCase);
+        private static readonly Regex QuadKeyTile = new Regex(@"/[a-z]([0-3]+)\.(png|jpe?g)$", RegexOptions.IgnoreCase);
 
         private static bool TryTile(HttpListenerRequest request, out int z, out int x, out int y, out string ext)
         {
@@ -18,6 +20,19 @@ namespace MapServer
             {
                 ext = m.Groups[4].Value;
                 return int.TryParse(m.Groups[1].Value, out z) & int.TryParse(m.Groups[2].Value, out x) & int.TryParse(m.Groups[3].Value, out y);
+            }
+            m = QuadKeyTile.Match(request.Url.AbsolutePath);
+            if (m.Success)
+            {
+                ext = m.Groups[2].Value;
+                z = m.Groups[1].Value.Length;
+                x = y = 0;
+                foreach (char digit in m.Groups[1].Value)
+                {
+                    x = 2 * x + (digit - '0') % 2;
+                    y = 2 * y + (digit - '0') / 2;
+                }
+                return true;
             }
             ext = "png";
             return int.TryParse(Program.Param(request, "z"), out z) & int.TryParse(Program.Param(request, "x"), out x)
