@@ -16,6 +16,8 @@ namespace Autodesk.AutoCAD.DatabaseServices
         private double linetypeScale = 1.0;
         private LineWeight lineWeight = LineWeight.ByLayer;
         private bool visible = true;
+        // The drawing whose layer a clone (not in any database) keeps, as the CAD's clone does.
+        [NonSerialized] private Database layerDb;
 
         /// <summary>In a database the layer must exist there (eKeyNotFound otherwise).</summary>
         public string Layer
@@ -25,8 +27,15 @@ namespace Autodesk.AutoCAD.DatabaseServices
         }
         public ObjectId LayerId
         {
-            get => db == null ? ObjectId.Null : ((LayerTable)db.Get(db.LayerTableId)).Lookup(layer);
-            set => Layer = ((LayerTableRecord)value.db.Get(value)).Name;
+            get => (db ?? layerDb) == null ? ObjectId.Null : ((LayerTable)(db ?? layerDb).Get((db ?? layerDb).LayerTableId)).Lookup(layer);
+            set { if (db == null) layerDb = value.db; Layer = ((LayerTableRecord)value.db.Get(value)).Name; }
+        }
+
+        public override object Clone()
+        {
+            var c = (Entity)base.Clone();
+            c.layerDb = db ?? layerDb;
+            return c;
         }
         public Color Color { get => color; set => Set(ref color, value); }
         public int ColorIndex { get => color.ColorIndex; set => Color = Color.FromColorIndex(ColorMethod.ByAci, (short)value); }

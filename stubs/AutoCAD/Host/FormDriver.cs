@@ -2,8 +2,11 @@
 // click on the host's (virtual) screen. While a modal dialog is open, a WinForms timer of the host's main
 // thread ticks inside the dialog's message loop: the dialog and its controls are written to the command
 // line, and each answer line is applied: "name=value" sets a control (a list or drop-down takes an item's
-// text or its number), a button's text or name clicks it, an empty line clicks the default (accept)
-// button if there is one, "*Cancel*" or the end of input closes the dialog with Cancel.
+// text or its number, a tab control a tab's, a tree view a node's text, path or number, a grid the number
+// of the row to select), "grid[row,column]=value" types into a grid's cell (the column by its name,
+// header or number; the new row's number adds a row) and "grid[row,column]" clicks it, a button's or
+// menu item's text or name clicks it, an empty line clicks the default (accept) button if there is one,
+// "*Cancel*" or the end of input closes the dialog with Cancel. A dialog shown again is answered anew.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -18,7 +21,9 @@ namespace AcadHost
     public static class FormDriver
     {
         private static Timer timer;
-        // The dialogs being answered; a button may open another dialog on top (answered first).
+        // The dialogs being answered in their current showing; a button may open another dialog on top
+        // (answered first). A dialog leaves the set when it closes, so that it is answered again when shown again;
+        // one that a button hides and shows again (to pick in the drawing) stays.
         private static readonly HashSet<Form> driving = new HashSet<Form>();
 
         public static void Start()
@@ -34,8 +39,17 @@ namespace AcadHost
             var form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible && !f.IsDisposed && !driving.Contains(f));
             if (form == null) return;
             driving.Add(form);
-            try { Answer(form); }
-            finally { driving.Remove(form); }
+            FormClosedEventHandler closed = null;
+            closed = (s, e) =>
+            {
+                driving.Remove(form);
+                form.FormClosed -= closed;
+            };
+            form.FormClosed += closed;
+            form.Disposed += (s, e) => driving.Remove(form);
+            // Mono's ShowDialog keeps the result of the form's previous showing.
+            form.DialogResult = DialogResult.None;
+            Answer(form);
         }
 
         private static void Answer(Form form)
@@ -53,30 +67,51 @@ namespace AcadHost
                     continue;
                 }
                 var eq = line.IndexOf('=');
+                // "name" or "name[row,column]", before any "=value".
+                var name = (eq > 0 ? line.Substring(0, eq) : line).Trim();
+                string cell = null;
+                var bracket = name.IndexOf('[');
+                if (bracket > 0 && name.EndsWith("]")) { cell = name.Substring(bracket + 1, name.Length - bracket - 2); name = name.Substring(0, bracket).Trim(); }
+                var control = Controls(form).FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) ?? (eq > 0 ? Labelled(form, name) : null);
                 if (eq > 0)
                 {
-                    var name = line.Substring(0, eq).Trim();
-                    var control = Controls(form).FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) ?? Labelled(form, name);
-                    var error = control == null ? "no control " + name : Set(control, line.Substring(eq + 1).Trim());
+                    var value = line.Substring(eq + 1).Trim();
+                    var error = control == null ? "no control " + name
+                        : cell == null ? Set(control, value)
+                        : control is DataGridView grid ? Type(grid, cell, value) : name + " has no cells";
                     if (error != null) CommandLine.Out.WriteLine("  " + error);
+                    // Another tab shows other controls.
+                    else if (control is TabControl) CommandLine.Out.WriteLine(Describe(form));
+                    continue;
+                }
+                if (cell != null && control is DataGridView clicked)
+                {
+                    var error = Cell(clicked, cell, out var row, out var column);
+                    if (error != null) { CommandLine.Out.WriteLine("  " + error); continue; }
+                    Click(form, () => ClickCell(clicked, row, column.Index));
+                    if (!form.IsDisposed && form.Visible && form.DialogResult == DialogResult.None) CommandLine.Out.WriteLine(Describe(form));
                     continue;
                 }
                 var button = Buttons(form).FirstOrDefault(b => string.Equals(Plain(b.Text), line, StringComparison.OrdinalIgnoreCase) || string.Equals(b.Name, line, StringComparison.OrdinalIgnoreCase));
-                if (button == null) { CommandLine.Out.WriteLine("  no button " + line); continue; }
-                Click(form, button);
+                var item = button != null ? null : MenuItems(form).FirstOrDefault(m => string.Equals(Plain(m.Text), line, StringComparison.OrdinalIgnoreCase) || string.Equals(m.Name, line, StringComparison.OrdinalIgnoreCase));
+                if (button == null && item == null) { CommandLine.Out.WriteLine("  no button " + line); continue; }
+                if (button != null) Click(form, button);
+                else Click(form, item.PerformClick);
                 if (!form.IsDisposed && form.Visible && form.DialogResult == DialogResult.None) CommandLine.Out.WriteLine(Describe(form));
             }
         }
 
         /// <summary>Clicks the button. A timer does not tick again while its own tick runs (Mono), so a
         /// dialog the click opens is answered through a timer of its own.</summary>
-        private static void Click(Form form, Button button)
+        private static void Click(Form form, Button button) => Click(form, button.PerformClick);
+
+        private static void Click(Form form, Action click)
         {
             using (var nested = new Timer { Interval = 150 })
             {
                 nested.Tick += (s, e) => Drive();
                 nested.Start();
-                button.PerformClick();
+                click();
                 Application.DoEvents();
                 nested.Stop();
             }
@@ -109,6 +144,28 @@ namespace AcadHost
 
         private static IEnumerable<Button> Buttons(Form form) => Controls(form).OfType<Button>().Where(b => b.Visible && b.Enabled);
 
+        /// <summary>The enabled menu items without submenus, of the menus and tool strips on the form.</summary>
+        private static IEnumerable<ToolStripItem> MenuItems(Form form) =>
+            Controls(form).OfType<ToolStrip>().Where(s => s.Visible).SelectMany(s => MenuItems(s.Items));
+
+        private static IEnumerable<ToolStripItem> MenuItems(ToolStripItemCollection items)
+        {
+            foreach (ToolStripItem i in items)
+            {
+                var sub = (i as ToolStripDropDownItem)?.DropDownItems;
+                if (sub != null && sub.Count > 0) foreach (var j in MenuItems(sub)) yield return j;
+                else if (i.Enabled && Plain(i.Text) != "" && !(i is ToolStripSeparator)) yield return i;
+            }
+        }
+
+        /// <summary>Every node of the tree, parents before their children.</summary>
+        private static List<TreeNode> Nodes(TreeNodeCollection nodes)
+        {
+            var all = new List<TreeNode>();
+            foreach (TreeNode n in nodes) { all.Add(n); all.AddRange(Nodes(n.Nodes)); }
+            return all;
+        }
+
         private static string Describe(Form form)
         {
             var sb = new StringBuilder("[dialog] " + form.Text);
@@ -121,6 +178,8 @@ namespace AcadHost
                 if (v != null) sb.Append("\n  " + v);
             }
             sb.Append("\n  buttons: " + string.Join(" | ", Buttons(form).Select(b => (Plain(b.Text) != "" ? Plain(b.Text) : b.Name) + (form.AcceptButton == b ? " (default)" : ""))));
+            var items = MenuItems(form).ToList();
+            if (items.Count > 0) sb.Append("\n  menu: " + string.Join(" | ", items.Select(m => Plain(m.Text) + " (" + m.Name + ")")));
             return sb.ToString();
         }
 
@@ -136,7 +195,11 @@ namespace AcadHost
                 case ComboBox b: return b.Name + "=" + b.Text + Items(b.Items);
                 case CheckedListBox x: return x.Name + ": " + string.Join(", ", x.Items.Cast<object>().Select((o, i) => i + (x.GetItemChecked(i) ? "[x] " : "[ ] ") + o));
                 case ListBox x: return x.Name + "=" + (x.SelectedItem ?? "") + Items(x.Items);
-                case DataGridView g: return g.Name + ": " + string.Join("; ", g.Rows.Cast<DataGridViewRow>().Select(r => string.Join(",", r.Cells.Cast<DataGridViewCell>().Select(k => k.Value))));
+                case TabControl t: return t.Name + "=" + t.SelectedTab?.Text + Items(t.TabPages.Cast<TabPage>().Select(p => p.Text).ToList());
+                case TreeView t: return t.Name + "=" + t.SelectedNode?.FullPath + Items(Nodes(t.Nodes).Select(n => n.FullPath).ToList());
+                case DataGridView g:
+                    return g.Name + "=" + g.CurrentCell?.RowIndex + "  columns {" + string.Join(" | ", g.Columns.Cast<DataGridViewColumn>().Select(k => k.Index + ": " + (k.Name == "" ? k.HeaderText : k.Name + (k.HeaderText != "" && k.HeaderText != k.Name ? " (" + k.HeaderText + ")" : "")))) + "}" +
+                           string.Concat(g.Rows.Cast<DataGridViewRow>().Select(r => "\n    " + r.Index + (r.IsNewRow ? " (new)" : "") + ": " + string.Join(",", r.Cells.Cast<DataGridViewCell>().Select(k => k.Value))));
             }
             return null;
         }
@@ -147,12 +210,11 @@ namespace AcadHost
         /// <summary>Sets a control from text; returns an error text or null.</summary>
         private static string Set(Control c, string v)
         {
-            bool Bool() => v == "1" || v.Equals("true", StringComparison.OrdinalIgnoreCase) || v.Equals("yes", StringComparison.OrdinalIgnoreCase) || v.Equals("x", StringComparison.OrdinalIgnoreCase);
             switch (c)
             {
                 case TextBox t: t.Text = v; return null;
-                case CheckBox k: k.Checked = Bool(); return null;
-                case RadioButton r: r.Checked = Bool(); return null;
+                case CheckBox k: k.Checked = Bool(v); return null;
+                case RadioButton r: r.Checked = Bool(v); return null;
                 case NumericUpDown n:
                     if (!decimal.TryParse(v, NumberStyles.Number, CultureInfo.InvariantCulture, out var d)) return "not a number: " + v;
                     n.Value = Math.Max(n.Minimum, Math.Min(n.Maximum, d)); return null;
@@ -164,8 +226,75 @@ namespace AcadHost
                 case ComboBox b:
                     if (b.DropDownStyle == ComboBoxStyle.DropDownList) return Select(b.Items, v, i => b.SelectedIndex = i);
                     b.Text = v; return null;
+                // A user's click on a tab selects it and raises the control's Click.
+                case TabControl t: return Select(t.TabPages.Cast<TabPage>().Select(p => p.Text).ToList(), v, i => { t.SelectedIndex = i; OnClick.Invoke(t, new object[] { EventArgs.Empty }); });
+                case TreeView t:
+                    var nodes = Nodes(t.Nodes);
+                    var node = nodes.FirstOrDefault(n => string.Equals(n.Text, v, StringComparison.OrdinalIgnoreCase));
+                    return node != null ? Select(() => t.SelectedNode = node) : Select(nodes.Select(n => n.FullPath).ToList(), v, i => t.SelectedNode = nodes[i]);
+                case DataGridView g:
+                    if (!int.TryParse(v, out var row) || row < 0 || row >= g.Rows.Count) return "no row " + v;
+                    return Current(g, row, g.Columns.Cast<DataGridViewColumn>().FirstOrDefault(k => k.Visible)?.Index ?? 0);
             }
             return c.Name + " cannot be set";
+        }
+
+        private static readonly MethodInfo OnClick = typeof(Control).GetMethod("OnClick", BindingFlags.Instance | BindingFlags.NonPublic);
+
+        private static string Select(Action select) { select(); return null; }
+
+        private static bool Bool(string v) => v == "1" || v.Equals("true", StringComparison.OrdinalIgnoreCase) || v.Equals("yes", StringComparison.OrdinalIgnoreCase) || v.Equals("x", StringComparison.OrdinalIgnoreCase);
+
+        /// <summary>Makes the cell current, which selects its row (and moves a bound grid's position).</summary>
+        private static string Current(DataGridView g, int row, int column)
+        {
+            g.CurrentCell = g.Rows[row].Cells[column];
+            if (g.DataSource != null && !g.Rows[row].IsNewRow) ((CurrencyManager)g.BindingContext[g.DataSource, g.DataMember]).Position = row;
+            return null;
+        }
+
+        /// <summary>The cell "row,column": the column by its name, header or number.</summary>
+        private static string Cell(DataGridView g, string cell, out int row, out DataGridViewColumn column)
+        {
+            var parts = cell.Split(',');
+            column = null;
+            if (parts.Length != 2 || !int.TryParse(parts[0].Trim(), out row) || row < 0 || row >= g.Rows.Count) { row = -1; return "no row " + cell; }
+            var name = parts[1].Trim();
+            column = g.Columns.Cast<DataGridViewColumn>().FirstOrDefault(k => string.Equals(k.Name, name, StringComparison.OrdinalIgnoreCase) || string.Equals(k.HeaderText, name, StringComparison.OrdinalIgnoreCase))
+                     ?? (int.TryParse(name, out var i) && i >= 0 && i < g.Columns.Count ? g.Columns[i] : null);
+            return column == null ? "no column " + name : null;
+        }
+
+        /// <summary>A user's click on a cell: it becomes current, then the grid raises CellClick and CellContentClick.</summary>
+        private static void ClickCell(DataGridView g, int row, int column)
+        {
+            Current(g, row, column);
+            var e = new DataGridViewCellEventArgs(column, row);
+            foreach (var name in new[] { "OnCellClick", "OnCellContentClick" })
+                typeof(DataGridView).GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(g, new object[] { e });
+        }
+
+        /// <summary>Types v into the cell "row,column", as a user does: typing into the new row adds a row.</summary>
+        private static string Type(DataGridView g, string cell, string v)
+        {
+            var error = Cell(g, cell, out var row, out var column);
+            if (error != null) return error;
+            if (column.ReadOnly) return column.Name + " is read-only";
+            if (g.Rows[row].IsNewRow)
+            {
+                if (g.DataSource != null) ((CurrencyManager)g.BindingContext[g.DataSource, g.DataMember]).AddNew();
+                else g.Rows.Add();
+            }
+            Current(g, row, column.Index);
+            var c = g.Rows[row].Cells[column.Index];
+            var type = Nullable.GetUnderlyingType(c.ValueType ?? typeof(string)) ?? c.ValueType ?? typeof(string);
+            try
+            {
+                c.Value = c is DataGridViewCheckBoxCell ? Bool(v) : type == typeof(object) || type == typeof(string) ? v : Convert.ChangeType(v, type, CultureInfo.CurrentCulture);
+            }
+            catch (FormatException) { return "not a " + type.Name + ": " + v; }
+            if (g.DataSource != null) ((CurrencyManager)g.BindingContext[g.DataSource, g.DataMember]).EndCurrentEdit();
+            return null;
         }
 
         private static string Select(System.Collections.IList items, string v, Action<int> select)

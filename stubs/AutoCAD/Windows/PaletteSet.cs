@@ -1,11 +1,10 @@
 // Stands in for Autodesk.AutoCAD.Windows.PaletteSet (added for 008 TopoWebMaps): a named set of dockable
-// panels, each a WinForms control. There is no docking frame here: showing the set writes its panels to
-// the command line.
+// panels, each a WinForms control. There is no docking frame here: showing the set shows its panels in a
+// window of their own, modal until it is closed, which the host answers from the command line as a dialog.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
-using Autodesk.AutoCAD.EditorInput;
 
 namespace Autodesk.AutoCAD.Windows
 {
@@ -44,10 +43,18 @@ namespace Autodesk.AutoCAD.Windows
             get => visible;
             set
             {
-                visible = value;
-                if (value)
-                    foreach (var p in palettes)
-                        CommandLine.Out.WriteLine("[palette " + Name + "] " + p.Name + " (" + p.Control.GetType().Name + ")");
+                if (!value || visible) { visible = value; return; }
+                visible = true;
+                using (var window = new Form { Text = Name, ClientSize = Size, StartPosition = FormStartPosition.CenterScreen })
+                {
+                    var panels = new FlowLayoutPanel { Dock = DockStyle.Fill, AutoScroll = true };
+                    foreach (var p in palettes) panels.Controls.Add(p.Control);
+                    window.Controls.Add(panels);
+                    window.ShowDialog();
+                    // The panels stay the set's, for its next showing.
+                    panels.Controls.Clear();
+                }
+                visible = false;
             }
         }
     }
