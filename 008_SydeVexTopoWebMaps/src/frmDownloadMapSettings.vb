@@ -13,6 +13,8 @@ Public Class frmDownloadMapSettings
     Public frmWMS As dlgWMSDetails
     Dim DwgPath As String
     Public WMSServersList As New Dictionary(Of String, MyWmsLayer)
+    ''' <summary>The layer node chosen in trvWMSLayers; the tree forgets its SelectedNode once the dialog closes (Mono).</summary>
+    Public WmsLayerNode As TreeNode
     Private lstOfxyzData As New List(Of xyzData)
 
 
@@ -116,7 +118,8 @@ Public Class frmDownloadMapSettings
             ' Otherwise the additions, edits and deletions made in this session are not written.
             If Not trvWMSLayers.SelectedNode Is Nothing Then
                 My.Settings.cWmsLayer = trvWMSLayers.SelectedNode.Text
-                Dim fs As New StreamWriter(GetCDir() & "\wmslist.txt", False)
+                ' Load splits the lines at CR, whatever the system's line ending.
+                Dim fs As New StreamWriter(GetCDir() & "\wmslist.txt", False) With {.NewLine = vbCrLf}
                 For Each i As MyWmsLayer In WMSServersList.Values
                     ' Load accepts only 2 or 5 fields per line, so no field may contain ';'. The
                     ' space after ';' in the short form is removed by Load's Trim.
@@ -369,6 +372,7 @@ Public Class frmDownloadMapSettings
 
     End Sub
     Private Sub trvWMSLayers_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles trvWMSLayers.AfterSelect
+        WmsLayerNode = e.Node
         opti()
     End Sub
     ''' <summary>

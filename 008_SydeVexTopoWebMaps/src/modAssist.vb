@@ -49,14 +49,15 @@ Public Module modAssist
 
     ''' <summary>
     ''' The licence client, for this program's serial number and VAT id (My.Settings.lckSN,
-    ''' lckVatId).
+    ''' lckVatId); the licence form's EULA button opens Help/EULA.pdf beside the manual.
     ''' </summary>
     Public ReadOnly Property MyLocker As Locker
         Get
             If m_Locker Is Nothing Then
                 Dim trial As New TrialConfiguration(New SmptpConfiguration("", "", "", 0, "", ""), 0, 0)
                 m_Locker = New Locker(New ApplicationInfo(LockerAppId, LockerAppVersion), New Vat(My.Settings.lckVatId),
-                                      New SerialNumber(My.Settings.lckSN), trial, GetType(modAssist).Assembly, "")
+                                      New SerialNumber(My.Settings.lckSN), trial, GetType(modAssist).Assembly,
+                                      Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "..", "Help", "EULA.pdf")))
             End If
             Return m_Locker
         End Get
@@ -598,13 +599,13 @@ Public Module modAssist
 
     ''' <summary>
     ''' Writes the world file of an image entity (inside the caller's transaction). False for image
-    ''' formats other than jpg, tif, bmp, png and ecw.
+    ''' formats without a world-file extension (WorldFileExtension).
     ''' </summary>
     Public Function ExportTfw(imageId As ObjectId) As Boolean
         Dim img As RasterImage = imageId.GetObject(OpenMode.ForRead)
         Dim fileName As String = CType(img.ImageDefId.GetObject(OpenMode.ForRead), RasterImageDef).ActiveFileName
         Dim ext As String = Path.GetExtension(fileName).ToLowerInvariant()
-        If Not {".jpg", ".jpeg", ".tif", ".tiff", ".bmp", ".png", ".ecw"}.Contains(ext) Then Return False
+        If WorldFileExtension(ext) Is Nothing Then Return False
         ' Pixel space runs right along a row and down the image, with the upper-left pixel's centre
         ' at (0,0); the world file holds the steps and that centre.
         Dim m As Matrix3d = img.PixelToModelTransform

@@ -541,6 +541,23 @@ Public Class CoordDialogCommandTests
     End Sub
 
     <Fact>
+    Public Sub PointInfoDestinationLeavesTheDrawingsSavedSystemAlone()
+        Dim settings = Global.SydeVex.TopoWebMaps.My.MySettings.Default
+        settings.EPSG = "2100"
+        Dim palette As New ctlPointInfo
+        RunWith(Of frmSetSRS)(
+            Sub(f)
+                Ctl(Of TextBox)(f, "txtFilter").Text = "4326"
+                Ctl(Of ListBox)(f, "lstSRS").SelectedIndex = 0
+                Ctl(Of Button)(f, "OK_Button").PerformClick()
+            End Sub, Sub() GetType(ctlPointInfo).GetMethod("cmdDestSRS_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(palette, {Nothing, EventArgs.Empty}))
+
+        Assert.Equal("4326", TwToEPSG)
+        Assert.Equal("2100", TwEPSG)
+        Assert.Equal("2100", settings.EPSG)
+    End Sub
+
+    <Fact>
     Public Sub BoundaryTableOnItsLayerAndTheLayerBackAfterwardsOrOnEscape()
         Dim pl As New Polyline
         For Each v In {New Point2d(476000, 4202000), New Point2d(476100, 4202000), New Point2d(476100, 4202100), New Point2d(476000, 4202100)}

@@ -96,7 +96,15 @@ namespace Sydevex.LiveLockerClient.UI
         {
             try
             {
-                Process.Start(_locker.EulaFile);
+                try
+                {
+                    Process.Start(_locker.EulaFile);
+                }
+                catch (System.ComponentModel.Win32Exception) when (Type.GetType("Mono.Runtime") != null && System.IO.File.Exists(_locker.EulaFile))
+                {
+                    // Mono's shell execute can't reach the desktop's opener: it is called directly.
+                    Process.Start(new ProcessStartInfo("xdg-open", "\"" + _locker.EulaFile + "\"") { UseShellExecute = false });
+                }
             }
             catch (Exception)
             {

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Chooses the drawing's coordinate system: one of the systems of SRID.csv (filtered by the text
-''' in the box, kept in My.Settings.SRSFilter) or a Hatt map sheet. OK sets TwEPSG and
-''' My.Settings.EPSG.
+''' in the box, My.Settings.SRSFilter) or a Hatt map sheet. OK sets TwEPSG; TwSetSRS saves it as
+''' the drawing's system (My.Settings.EPSG), with the filter.
 ''' </summary>
 Public Class frmSetSRS
     Inherits Form
@@ -67,9 +67,6 @@ Public Class frmSetSRS
             Exit Sub
         End If
         TwEPSG = Codes(lstSRS.SelectedIndex)
-        My.Settings.EPSG = TwEPSG
-        If optiEPSG.Checked Then My.Settings.SRSFilter = txtFilter.Text
-        My.Settings.Save()
         Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub

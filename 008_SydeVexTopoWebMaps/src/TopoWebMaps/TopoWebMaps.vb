@@ -1020,7 +1020,7 @@ Public Class TopoWebMaps
         Dim myfilename As String = "manual.pdf"
         Dim pathname As String = ""
 
-        pathname = Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "..\\", "Help", myfilename)
+        pathname = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "..", "Help", myfilename))
         If System.IO.File.Exists(pathname) = True Then
             OpenDocument(pathname)
             Exit Sub
@@ -1272,7 +1272,7 @@ Public Class TopoWebMaps
             Dim frmts As New TwDownloadMaps
             If frm.MapSource = MapSource.mpsWMS Then
                 WmsServer = frm.WMSServersList(frm.cmbWMS.Text).Url
-                WmsLayer = frm.trvWMSLayers.SelectedNode.Tag
+                WmsLayer = frm.WmsLayerNode.Tag
                 TheWmsLayer = frm.WMSServersList(frm.cmbWMS.Text)
                 TheWmsLayer.LayerName = WmsLayer
                 frmts.WmsUserName = TheWmsLayer.UserName
@@ -1406,7 +1406,11 @@ Public Class TopoWebMaps
         End If
 
         Dim MyDlg As New frmSetSRS
-        Application.ShowModalDialog(MyDlg)
+        If Application.ShowModalDialog(MyDlg) = System.Windows.Forms.DialogResult.OK Then
+            My.Settings.EPSG = TwEPSG
+            If MyDlg.optiEPSG.Checked Then My.Settings.SRSFilter = MyDlg.txtFilter.Text
+            My.Settings.Save()
+        End If
 
         ' The palette's source label and solution are refreshed for the newly chosen system.
         If TwCtlPointInfo IsNot Nothing Then
