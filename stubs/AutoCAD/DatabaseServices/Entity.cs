@@ -27,7 +27,7 @@ namespace Autodesk.AutoCAD.DatabaseServices
         }
         public ObjectId LayerId
         {
-            get => (db ?? layerDb) == null ? ObjectId.Null : ((LayerTable)(db ?? layerDb).Get((db ?? layerDb).LayerTableId)).Lookup(layer);
+            get { var d = db ?? layerDb; return d == null ? ObjectId.Null : ((LayerTable)d.Get(d.LayerTableId)).Lookup(layer); }
             set { if (db == null) layerDb = value.db; Layer = ((LayerTableRecord)value.db.Get(value)).Name; }
         }
 

@@ -46,7 +46,6 @@ namespace AcadHost
                 form.FormClosed -= closed;
             };
             form.FormClosed += closed;
-            form.Disposed += (s, e) => driving.Remove(form);
             // Mono's ShowDialog keeps the result of the form's previous showing.
             form.DialogResult = DialogResult.None;
             Answer(form);
