@@ -1,8 +1,10 @@
 // Stands in for the slippy-map tile servers (OpenStreetMap, OpenCycleMap, MapQuest, XYZ templates, Bing): any
 // request whose path ends in /z/x/y.png (or .jpg/.jpeg), or in a Bing tile name (a letter and the quadkey,
 // /a120.jpeg: one digit 0-3 per level, the column bit plus twice the row bit), or that carries x, y and z in
-// its query, gets a plain 256 x 256 tile of that format naming its z/x/y.
+// its query or as &-separated pairs in its path (Google's /vt/lyrs=s&x=1&y=2&z=3), gets a plain 256 x 256
+// tile of that format naming its z/x/y.
 using System;
+using System.Linq;
 using System.Net;
 using System.Text.RegularExpressions;
 
@@ -35,8 +37,16 @@ namespace MapServer
                 return true;
             }
             ext = "png";
-            return int.TryParse(Program.Param(request, "z"), out z) & int.TryParse(Program.Param(request, "x"), out x)
-                & int.TryParse(Program.Param(request, "y"), out y);
+            return int.TryParse(Param(request, "z"), out z) & int.TryParse(Param(request, "x"), out x)
+                & int.TryParse(Param(request, "y"), out y);
+        }
+
+        /// <summary>The named value of the query, else of the &-separated name=value pairs of the path's last segment.</summary>
+        private static string Param(HttpListenerRequest request, string name)
+        {
+            var path = request.Url.AbsolutePath;
+            return Program.Param(request, name) ?? path.Substring(path.LastIndexOf('/') + 1).Split('&').Select(p => p.Split(new[] { '=' }, 2))
+                .FirstOrDefault(p => p.Length == 2 && string.Equals(p[0], name, StringComparison.OrdinalIgnoreCase))?[1];
         }
 
         public bool CanHandle(HttpListenerRequest request)
