@@ -547,7 +547,7 @@ Public Class frmDownloadMapSettings
     End Function
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        System.Diagnostics.Process.Start("http://www.inspire.okxe.gr/images/Files/Licences/Licence_OKXE_BY_v1.0.pdf")
+        OpenDocument("http://www.inspire.okxe.gr/images/Files/Licences/Licence_OKXE_BY_v1.0.pdf")
     End Sub
 
     Private Sub chkCurrentScale_CheckedChanged(sender As Object, e As EventArgs) Handles chkCurrentScale.CheckedChanged
@@ -572,7 +572,7 @@ Public Class frmDownloadMapSettings
     End Sub
 
     Private Sub LinkLabel7_LinkClicked(sender As Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel7.LinkClicked
-        System.Diagnostics.Process.Start("http://www.opencyclemap.org/")
+        OpenDocument("http://www.opencyclemap.org/")
     End Sub
 
     Private Sub LinkLabel5_LinkClicked(sender As Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
@@ -663,7 +663,7 @@ Public Class frmDownloadMapSettings
     End Sub
 
     Private Sub lblInstructiosLink_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblInstructiosLink.LinkClicked
-        System.Diagnostics.Process.Start("https://qgis.gr/ypovathra-ton-google-maps-layers-bing-qgis-3/")
+        OpenDocument("https://qgis.gr/ypovathra-ton-google-maps-layers-bing-qgis-3/")
     End Sub
 
     Private Sub OpenFileDialog1_FileOk(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog1.FileOk

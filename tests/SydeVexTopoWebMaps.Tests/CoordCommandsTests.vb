@@ -407,6 +407,18 @@ Public Class CoordCommandTests
     End Sub
 
     <Fact>
+    Public Sub MapDialogLinksOpenTheirPages()
+        Dim click As MethodInfo = GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Using frm As New frmDownloadMapSettings
+            For Each link As LinkLabel In {frm.LinkLabel1, frm.LinkLabel7, frm.lblInstructiosLink}
+                click.Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+            Next
+        End Using
+        Assert.Equal({"http://www.inspire.okxe.gr/images/Files/Licences/Licence_OKXE_BY_v1.0.pdf", "http://www.opencyclemap.org/",
+                      "https://qgis.gr/ypovathra-ton-google-maps-layers-bing-qgis-3/"}, Opened(3).OrderBy(Function(u) u, StringComparer.Ordinal))
+    End Sub
+
+    <Fact>
     Public Sub MapPositionFromTheClipboardOrAPastedUrlUnderACross()
         ' The clipboard is read first (it needs a single-threaded apartment, as the CAD's own thread).
         Dim out As String = Nothing, failure As Exception = Nothing

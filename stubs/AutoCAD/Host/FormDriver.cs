@@ -5,8 +5,9 @@
 // text or its number, a tab control a tab's, a tree view a node's text, path or number, a grid the number
 // of the row to select), "grid[row,column]=value" types into a grid's cell (the column by its name,
 // header or number; the new row's number adds a row) and "grid[row,column]" clicks it, a button's or
-// menu item's text or name clicks it, an empty line clicks the default (accept) button if there is one,
-// "*Cancel*" or the end of input closes the dialog with Cancel. A dialog shown again is answered anew.
+// menu item's or link's text or name clicks it, "Folder=<path>" chooses a folder chooser's folder, an
+// empty line clicks the default (accept) button if there is one, "*Cancel*" or the end of input closes
+// the dialog with Cancel. A dialog shown again is answered anew.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -71,7 +72,7 @@ namespace AcadHost
                 string cell = null;
                 var bracket = name.IndexOf('[');
                 if (bracket > 0 && name.EndsWith("]")) { cell = name.Substring(bracket + 1, name.Length - bracket - 2); name = name.Substring(0, bracket).Trim(); }
-                var control = Controls(form).FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) ?? (eq > 0 ? Labelled(form, name) : null);
+                var control = Controls(form).FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) ?? (eq > 0 ? Labelled(form, name) ?? Controls(form).FirstOrDefault(c => string.Equals(name, "Folder", StringComparison.OrdinalIgnoreCase) && Chooser(c) != null) : null);
                 if (eq > 0)
                 {
                     var value = line.Substring(eq + 1).Trim();
@@ -93,9 +94,12 @@ namespace AcadHost
                 }
                 var button = Buttons(form).FirstOrDefault(b => string.Equals(Plain(b.Text), line, StringComparison.OrdinalIgnoreCase) || string.Equals(b.Name, line, StringComparison.OrdinalIgnoreCase));
                 var item = button != null ? null : MenuItems(form).FirstOrDefault(m => string.Equals(Plain(m.Text), line, StringComparison.OrdinalIgnoreCase) || string.Equals(m.Name, line, StringComparison.OrdinalIgnoreCase));
-                if (button == null && item == null) { CommandLine.Out.WriteLine("  no button " + line); continue; }
+                var link = button != null || item != null ? null : Links(form).FirstOrDefault(l => string.Equals(Plain(l.Text), line, StringComparison.OrdinalIgnoreCase) || string.Equals(l.Name, line, StringComparison.OrdinalIgnoreCase));
+                if (button == null && item == null && link == null) { CommandLine.Out.WriteLine("  no button " + line); continue; }
                 if (button != null) Click(form, button);
-                else Click(form, item.PerformClick);
+                else if (item != null) Click(form, item.PerformClick);
+                // A user's click on the link raises its LinkClicked.
+                else Click(form, () => OnLinkClicked.Invoke(link, new object[] { new LinkLabelLinkClickedEventArgs(link.Links.Count > 0 ? link.Links[0] : null) }));
                 if (!form.IsDisposed && form.Visible && form.DialogResult == DialogResult.None) CommandLine.Out.WriteLine(Describe(form));
             }
         }
@@ -120,7 +124,8 @@ namespace AcadHost
         {
             var cancel = form.CancelButton as Button;
             if (result == DialogResult.Cancel && cancel != null) Click(form, cancel);
-            if (!form.IsDisposed && form.Visible) form.DialogResult = result;
+            // Mono raises FormClosing as the result is set: a dialog that it opens is answered as a click's is.
+            if (!form.IsDisposed && form.Visible) Click(form, () => form.DialogResult = result);
         }
 
         private static string Plain(string text) => (text ?? "").Replace("&", "").Trim();
@@ -143,6 +148,8 @@ namespace AcadHost
 
         private static IEnumerable<Button> Buttons(Form form) => Controls(form).OfType<Button>().Where(b => b.Visible && b.Enabled);
 
+        private static IEnumerable<LinkLabel> Links(Form form) => Controls(form).OfType<LinkLabel>().Where(l => l.Visible && l.Enabled);
+
         /// <summary>The enabled menu items without submenus, of the menus and tool strips on the form.</summary>
         private static IEnumerable<ToolStripItem> MenuItems(Form form) =>
             Controls(form).OfType<ToolStrip>().Where(s => s.Visible).SelectMany(s => MenuItems(s.Items));
@@ -156,6 +163,9 @@ namespace AcadHost
                 else if (i.Enabled && Plain(i.Text) != "" && !(i is ToolStripSeparator)) yield return i;
             }
         }
+
+        /// <summary>The folder chooser (FolderBrowserDialog) whose folder tree this is (Mono keeps it in the tree), else null.</summary>
+        private static FolderBrowserDialog Chooser(Control c) => c.GetType().GetField("parentDialog", BindingFlags.Instance | BindingFlags.NonPublic)?.GetValue(c) as FolderBrowserDialog;
 
         /// <summary>Every node of the tree, parents before their children.</summary>
         private static List<TreeNode> Nodes(TreeNodeCollection nodes)
@@ -177,6 +187,8 @@ namespace AcadHost
                 if (v != null) sb.Append("\n  " + v);
             }
             sb.Append("\n  buttons: " + string.Join(" | ", Buttons(form).Select(b => (Plain(b.Text) != "" ? Plain(b.Text) : b.Name) + (form.AcceptButton == b ? " (default)" : ""))));
+            var links = Links(form).ToList();
+            if (links.Count > 0) sb.Append("\n  links: " + string.Join(" | ", links.Select(l => Plain(l.Text) + " (" + l.Name + ")")));
             var items = MenuItems(form).ToList();
             if (items.Count > 0) sb.Append("\n  menu: " + string.Join(" | ", items.Select(m => Plain(m.Text) + " (" + m.Name + ")")));
             return sb.ToString();
@@ -188,6 +200,7 @@ namespace AcadHost
             {
                 case Label l when !(c is LinkLabel) && Plain(l.Text) != "": return Plain(l.Text);
                 case TextBox t: return (t.Name == "" ? "" : t.Name + "=") + (t.UseSystemPasswordChar || t.PasswordChar != '\0' ? "***" : t.Text);
+                case TextBoxBase t: return (t.Name == "" ? "" : t.Name + "=") + t.Text;
                 case CheckBox k: return k.Name + "=" + (k.Checked ? "True" : "False") + "  (" + Plain(k.Text) + ")";
                 case RadioButton r: return r.Name + "=" + (r.Checked ? "True" : "False") + "  (" + Plain(r.Text) + ")";
                 case NumericUpDown n: return n.Name + "=" + n.Value.ToString(CultureInfo.InvariantCulture);
@@ -195,6 +208,7 @@ namespace AcadHost
                 case CheckedListBox x: return x.Name + ": " + string.Join(", ", x.Items.Cast<object>().Select((o, i) => i + (x.GetItemChecked(i) ? "[x] " : "[ ] ") + o));
                 case ListBox x: return x.Name + "=" + (x.SelectedItem ?? "") + Items(x.Items);
                 case TabControl t: return t.Name + "=" + t.SelectedTab?.Text + Items(t.TabPages.Cast<TabPage>().Select(p => p.Text).ToList());
+                case TreeView t when Chooser(t) != null: return "Folder=" + Chooser(t).SelectedPath;
                 case TreeView t: return t.Name + "=" + t.SelectedNode?.FullPath + Items(Nodes(t.Nodes).Select(n => n.FullPath).ToList());
                 case DataGridView g:
                     return g.Name + "=" + g.CurrentCell?.RowIndex + "  columns {" + string.Join(" | ", g.Columns.Cast<DataGridViewColumn>().Select(k => k.Index + ": " + (k.Name == "" ? k.HeaderText : k.Name + (k.HeaderText != "" && k.HeaderText != k.Name ? " (" + k.HeaderText + ")" : "")))) + "}" +
@@ -211,7 +225,7 @@ namespace AcadHost
         {
             switch (c)
             {
-                case TextBox t: t.Text = v; return null;
+                case TextBoxBase t: t.Text = v; return null;
                 case CheckBox k: k.Checked = Bool(v); return null;
                 case RadioButton r: r.Checked = Bool(v); return null;
                 case NumericUpDown n:
@@ -227,6 +241,10 @@ namespace AcadHost
                     b.Text = v; return null;
                 // A user's click on a tab selects it and raises the control's Click.
                 case TabControl t: return Select(t.TabPages.Cast<TabPage>().Select(p => p.Text).ToList(), v, i => { t.SelectedIndex = i; OnClick.Invoke(t, new object[] { EventArgs.Empty }); });
+                // A folder chooser takes the folder's path; one not there yet is made, as its Make New Folder does.
+                case TreeView t when Chooser(t) != null:
+                    try { System.IO.Directory.CreateDirectory(v); } catch (Exception e) { return e.Message; }
+                    Chooser(t).SelectedPath = v; return null;
                 case TreeView t:
                     var nodes = Nodes(t.Nodes);
                     var node = nodes.FirstOrDefault(n => string.Equals(n.Text, v, StringComparison.OrdinalIgnoreCase));
@@ -239,6 +257,7 @@ namespace AcadHost
         }
 
         private static readonly MethodInfo OnClick = typeof(Control).GetMethod("OnClick", BindingFlags.Instance | BindingFlags.NonPublic);
+        private static readonly MethodInfo OnLinkClicked = typeof(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance | BindingFlags.NonPublic);
 
         private static string Select(Action select) { select(); return null; }
 
