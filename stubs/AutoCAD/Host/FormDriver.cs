@@ -72,7 +72,7 @@ namespace AcadHost
                 string cell = null;
                 var bracket = name.IndexOf('[');
                 if (bracket > 0 && name.EndsWith("]")) { cell = name.Substring(bracket + 1, name.Length - bracket - 2); name = name.Substring(0, bracket).Trim(); }
-                var control = Controls(form).FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) ?? (eq > 0 ? Labelled(form, name) ?? Controls(form).FirstOrDefault(c => string.Equals(name, "Folder", StringComparison.OrdinalIgnoreCase) && Chooser(c) != null) : null);
+                var control = Controls(form).FirstOrDefault(c => string.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase)) ?? (eq > 0 ? Labelled(form, name) ?? (string.Equals(name, "Folder", StringComparison.OrdinalIgnoreCase) ? Controls(form).FirstOrDefault(c => Chooser(c) != null) : null) : null);
                 if (eq > 0)
                 {
                     var value = line.Substring(eq + 1).Trim();
@@ -92,9 +92,9 @@ namespace AcadHost
                     if (!form.IsDisposed && form.Visible && form.DialogResult == DialogResult.None) CommandLine.Out.WriteLine(Describe(form));
                     continue;
                 }
-                var button = Buttons(form).FirstOrDefault(b => string.Equals(Plain(b.Text), line, StringComparison.OrdinalIgnoreCase) || string.Equals(b.Name, line, StringComparison.OrdinalIgnoreCase));
-                var item = button != null ? null : MenuItems(form).FirstOrDefault(m => string.Equals(Plain(m.Text), line, StringComparison.OrdinalIgnoreCase) || string.Equals(m.Name, line, StringComparison.OrdinalIgnoreCase));
-                var link = button != null || item != null ? null : Links(form).FirstOrDefault(l => string.Equals(Plain(l.Text), line, StringComparison.OrdinalIgnoreCase) || string.Equals(l.Name, line, StringComparison.OrdinalIgnoreCase));
+                var button = Buttons(form).FirstOrDefault(b => Named(b.Text, b.Name, line));
+                var item = button != null ? null : MenuItems(form).FirstOrDefault(m => Named(m.Text, m.Name, line));
+                var link = button != null || item != null ? null : Links(form).FirstOrDefault(l => Named(l.Text, l.Name, line));
                 if (button == null && item == null && link == null) { CommandLine.Out.WriteLine("  no button " + line); continue; }
                 if (button != null) Click(form, button);
                 else if (item != null) Click(form, item.PerformClick);
@@ -129,6 +129,10 @@ namespace AcadHost
         }
 
         private static string Plain(string text) => (text ?? "").Replace("&", "").Trim();
+
+        /// <summary>Whether the answer names the control or item by its text or its name.</summary>
+        private static bool Named(string text, string name, string line) =>
+            string.Equals(Plain(text), line, StringComparison.OrdinalIgnoreCase) || string.Equals(name, line, StringComparison.OrdinalIgnoreCase);
 
         private static IEnumerable<Control> Controls(Control parent)
         {
@@ -208,7 +212,7 @@ namespace AcadHost
                 case CheckedListBox x: return x.Name + ": " + string.Join(", ", x.Items.Cast<object>().Select((o, i) => i + (x.GetItemChecked(i) ? "[x] " : "[ ] ") + o));
                 case ListBox x: return x.Name + "=" + (x.SelectedItem ?? "") + Items(x.Items);
                 case TabControl t: return t.Name + "=" + t.SelectedTab?.Text + Items(t.TabPages.Cast<TabPage>().Select(p => p.Text).ToList());
-                case TreeView t when Chooser(t) != null: return "Folder=" + Chooser(t).SelectedPath;
+                case TreeView t when Chooser(t) is FolderBrowserDialog chooser: return "Folder=" + chooser.SelectedPath;
                 case TreeView t: return t.Name + "=" + t.SelectedNode?.FullPath + Items(Nodes(t.Nodes).Select(n => n.FullPath).ToList());
                 case DataGridView g:
                     return g.Name + "=" + g.CurrentCell?.RowIndex + "  columns {" + string.Join(" | ", g.Columns.Cast<DataGridViewColumn>().Select(k => k.Index + ": " + (k.Name == "" ? k.HeaderText : k.Name + (k.HeaderText != "" && k.HeaderText != k.Name ? " (" + k.HeaderText + ")" : "")))) + "}" +
@@ -242,9 +246,9 @@ namespace AcadHost
                 // A user's click on a tab selects it and raises the control's Click.
                 case TabControl t: return Select(t.TabPages.Cast<TabPage>().Select(p => p.Text).ToList(), v, i => { t.SelectedIndex = i; OnClick.Invoke(t, new object[] { EventArgs.Empty }); });
                 // A folder chooser takes the folder's path; one not there yet is made, as its Make New Folder does.
-                case TreeView t when Chooser(t) != null:
+                case TreeView t when Chooser(t) is FolderBrowserDialog chooser:
                     try { System.IO.Directory.CreateDirectory(v); } catch (Exception e) { return e.Message; }
-                    Chooser(t).SelectedPath = v; return null;
+                    chooser.SelectedPath = v; return null;
                 case TreeView t:
                     var nodes = Nodes(t.Nodes);
                     var node = nodes.FirstOrDefault(n => string.Equals(n.Text, v, StringComparison.OrdinalIgnoreCase));
