@@ -68,7 +68,7 @@ namespace ExternalProcessDriver
                 FileName = this._filename,
                 UseShellExecute = true,
                 WindowStyle = ProcessWindowStyle.Hidden,
-                Arguments = arguments,
+                Arguments = string.IsNullOrEmpty(arguments) ? arguments : "\"" + arguments + "\"",
                 WorkingDirectory = Path.GetDirectoryName(_filename)
             }
         };
