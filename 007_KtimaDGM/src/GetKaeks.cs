@@ -33,7 +33,7 @@ namespace KtimaDGM
             }
             else if (features.Count() > 0)
             {
-                features = features.Select(x => new GmlReader.Result()
+                features = features.Where(x => x.Polygon != null).Select(x => new GmlReader.Result()
                 {
                     Date = x.Date,
                     Kaek = x.Kaek,

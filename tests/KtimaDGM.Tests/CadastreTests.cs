@@ -88,6 +88,20 @@ namespace KtimaDGM.Tests
         }
 
         [Fact]
+        public void AParcelThatFailsToReadIsLeftOutAndTheOthersAreKept()
+        {
+            StartServer(("050681726001", 476000, 4205000, 476040, 4205030), ("050681726002", 476040, 4205000, 476080, 4205030));
+            // The second parcel's ring loses its closing position.
+            var file = Path.Combine(Dir, "mapserver", "parcels.geojson");
+            var json = File.ReadAllText(file);
+            File.WriteAllText(file, json.Remove(json.LastIndexOf(",["), json.LastIndexOf("]]]") - json.LastIndexOf(",[") + 1));
+
+            var parcels = GetKaeks.GetKaeksMain(Box(476010, 4205010, 476070, 4205020), 2.0);
+
+            Assert.Equal("050681726001", Assert.Single(parcels).Kaek);
+        }
+
+        [Fact]
         public void ParcelsAreRebuiltOnSnappedLinesAndDrawnWithTheirCodes()
         {
             // The second parcel starts 2 cm off the first: snapping closes the gap.
