@@ -330,11 +330,9 @@ namespace KtimaDGM
                                         {
 
                                             IGeometry inter = geom.Intersection(geom1);
-                                            // The negative buffer removes intersections thinner
-                                            // than a tenth of the tolerance. A negative buffer of
-                                            // a point or a line is always empty, so only areal
-                                            // intersections pass this test.
-                                            if (!inter.Buffer(-nTolDist / 10).IsEmpty)
+                                            // Any non-empty intersection of the line with the
+                                            // polygon, whether points or lines, is examined below.
+                                            if (!inter.IsEmpty)
                                             {
                                              
                                                 if (inter.OgcGeometryType == OgcGeometryType.Point || inter.OgcGeometryType == OgcGeometryType.MultiPoint)

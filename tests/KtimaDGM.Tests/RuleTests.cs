@@ -118,6 +118,18 @@ namespace KtimaDGM.Tests
         }
 
         [Fact]
+        public void ALineCrossingABuildingIsMarkedWithTheCrossingPiece()
+        {
+            Add(Pl(true, 0, 0, 40, 0, 40, 30, 0, 30), "BLD");
+            Add(new Line(new Point3d(30, 10, 0), new Point3d(50, 10, 0)), "BLD");
+
+            var rule = KthmClass.FromString("BLD;AcceptOnlyClosedPolyline;false;true;false;false");
+
+            Assert.False(rule.IsOk);
+            Assert.Equal(10, Assert.Single(OnLayer<Polyline>("MarksforBLD")).Length, 6);
+        }
+
+        [Fact]
         public void ErrorMarksAPointWithACircleAsWideAsItsParcelCodeAndOnlyOnce()
         {
             Add(Text(10, 10, "0506817", 2), "PST_KAEK");
