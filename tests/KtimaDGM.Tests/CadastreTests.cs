@@ -94,7 +94,8 @@ namespace KtimaDGM.Tests
             // The second parcel's ring loses its closing position.
             var file = Path.Combine(Dir, "mapserver", "parcels.geojson");
             var json = File.ReadAllText(file);
-            File.WriteAllText(file, json.Remove(json.LastIndexOf(",["), json.LastIndexOf("]]]") - json.LastIndexOf(",[") + 1));
+            int lastPosition = json.LastIndexOf(",["), ringEnd = json.LastIndexOf("]]]");
+            File.WriteAllText(file, json.Remove(lastPosition, ringEnd - lastPosition + 1));
 
             var parcels = GetKaeks.GetKaeksMain(Box(476010, 4205010, 476070, 4205020), 2.0);
 
