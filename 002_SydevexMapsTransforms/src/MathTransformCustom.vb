@@ -559,7 +559,9 @@ Public Class MathTransformCustom
         _proj_greekGrid_to_dest = Nothing
         _proj_source_to_dest = Nothing
         _proj_source_to_greekGrid = Nothing
-        Source_Base_To_Dest_Base_Transform = CoordinateTransformationFactory.Create(sourceCS, destCS).MathTransform
+        Dim sb As ICoordinateSystem = If(TypeOf sourceCS Is CoordinateSystemBase, CType(sourceCS, CoordinateSystemBase).BaseCS, sourceCS)
+        Dim db As ICoordinateSystem = If(TypeOf destCS Is CoordinateSystemBase, CType(destCS, CoordinateSystemBase).BaseCS, destCS)
+        Source_Base_To_Dest_Base_Transform = CoordinateTransformationFactory.Create(sb, db).MathTransform
     End Sub
     Public Overrides Function Inverse() As IMathTransform
         ' Returns a new instance with the ends swapped and leaves this one unchanged. Returns
