@@ -56,7 +56,7 @@ Public Module Active
                 layer.Name = layerName
 
                 If color Is Nothing Then
-                    layer.Color = Autodesk.AutoCAD.Colors.Color.FromColorIndex(ColorMethod.ByLayer, 7)
+                    layer.Color = Autodesk.AutoCAD.Colors.Color.FromColorIndex(ColorMethod.ByAci, 7)
                 Else
                     layer.Color = color
                 End If

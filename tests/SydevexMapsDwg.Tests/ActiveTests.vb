@@ -33,6 +33,7 @@ Public Class ActiveTests
 
         Assert.Equal({"0", "ROADS", "RIVERS"}, Active.ListofAllLayers())
         Assert.Equal(7, Layer("ROADS").Color.ColorIndex)
+        Assert.True(Layer("ROADS").Color.IsByAci)
         Assert.Equal(LineWeight.ByLineWeightDefault, Layer("ROADS").LineWeight)
         Assert.Equal(5, Layer("RIVERS").Color.ColorIndex)
         Assert.Equal(LineWeight.LineWeight030, Layer("RIVERS").LineWeight)
