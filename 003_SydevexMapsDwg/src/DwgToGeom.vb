@@ -163,6 +163,7 @@ Public Class DwgToGeom
             For Each line As Line In collection
                 coords.Add(GetCoordinate(line.StartPoint))
                 coords.Add(GetCoordinate(line.EndPoint))
+                line.Dispose()
             Next
             collection.Dispose()
         End If
@@ -195,9 +196,23 @@ Public Class DwgToGeom
         Else
             Dim collection As New DBObjectCollection
             polyline2d.Explode(collection)
-            For Each line As Line In collection
-                coords.Add(GetCoordinate(line.StartPoint))
-                coords.Add(GetCoordinate(line.EndPoint))
+            For Each obj As DBObject In collection
+                If TypeOf obj Is Line Then
+                    Dim line = CType(obj, Line)
+                    coords.Add(GetCoordinate(line.StartPoint))
+                    coords.Add(GetCoordinate(line.EndPoint))
+                ElseIf TypeOf obj Is ArcEntity Then
+                    Dim arc = CType(obj, ArcEntity)
+                    Dim arcCoords = GetApproximatedCurveCoordinates(arc)
+                    ' The arc of a clockwise segment starts at the segment's end, so its points are
+                    ' reversed to run on from the previous point.
+                    Dim segmentStart = If(coords.Any(), coords.Last(), GetCoordinate(polyline2d.StartPoint))
+                    If GetCoordinate(arc.EndPoint).Distance(segmentStart) < GetCoordinate(arc.StartPoint).Distance(segmentStart) Then
+                        arcCoords = arcCoords.Reverse().ToArray()
+                    End If
+                    coords.AddRange(arcCoords)
+                End If
+                obj.Dispose()
             Next
             collection.Dispose()
         End If
@@ -416,9 +431,8 @@ Public Class DwgToGeom
                 'Fill tables with attribute data.
                 For Each blockReference In blockType.BlockReferences
                     Dim featureDataRow As FeatureDataRow = featureTable.NewRow()
-                    ' Each call constructs a new converter, which also resets the global geometry
-                    ' service provider.
-                    featureDataRow.Geometry = (New DwgToGeom).GetGeometry(blockReference)
+                    ' The geometry is built with this converter's factory.
+                    featureDataRow.Geometry = Me.GetGeometry(blockReference)
 
                     featureDataRow.Geometry.SRID = srid
                     For Each attributeId As ObjectId In blockReference.AttributeCollection
@@ -442,28 +456,25 @@ Public Class DwgToGeom
                             ' The fallback conversions below run only when the comment key equals
                             ' the tag in upper case.
                             If attributes.TryGetValue(attributeTag.ToUpper, attributeDataType) = True Then
-                                If attributeDataType.ToUpper = "DateTime".ToUpper Then
-                                    Dim Value As Object = Nothing
-                                    ' Example: "5/3/2020" parses as 5 March 2020. A date that
-                                    ' still fails leaves the cell empty and is not logged in
-                                    ' errorTable.
-                                    If DateTime.TryParseExact(attributeCode, "d/M/yyyy",
+                                Dim Value As Object = Nothing
+                                ' Example: "5/3/2020" parses as 5 March 2020. Of other Boolean
+                                ' text only "1" and "0" convert, to True and False; "True" and
+                                ' "False" already convert in the Try block.
+                                If attributeDataType.ToUpper = "DateTime".ToUpper AndAlso DateTime.TryParseExact(attributeCode, "d/M/yyyy",
                                         Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, Value) Then
 
-                                        featureDataRow(attributeTag) = Value
-                                    End If
-                                ElseIf attributeDataType.ToUpper = "Boolean".ToUpper Then
-                                    ' Only "1" gives True; any other text, such as "yes", gives
-                                    ' False. "True" and "False" already convert in the Try block.
+                                    featureDataRow(attributeTag) = Value
+                                ElseIf attributeDataType.ToUpper = "Boolean".ToUpper AndAlso (attributeCode = "1" OrElse attributeCode = "0") Then
                                     featureDataRow(attributeTag) = attributeCode = "1"
                                 Else
-                                    ' Other failed conversions are logged with the block's point,
-                                    ' and the cell is left unset.
+                                    ' Other failed conversions, such as a date that still fails or
+                                    ' "yes", are logged with the block's point, and the cell is left
+                                    ' unset.
                                     Dim errorRow = errorTable.NewRow
                                     errorRow("AttributeTag") = attributeTag
                                     errorRow("AttributeDataType") = attributeDataType
                                     errorRow("AttributeValue") = attributeCode
-                                    errorRow.Geometry = (New DwgToGeom).GetGeometry(blockReference)
+                                    errorRow.Geometry = Me.GetGeometry(blockReference)
 
                                     errorTable.AddRow(errorRow)
 
@@ -525,6 +536,7 @@ Public Class DwgToGeom
             coordinates = GetApproximatedCurveCoordinates(arc).Reverse().ToArray()
         End If
 
+        arc.Dispose()
         ' The end point is dropped because the polyline loop adds the next vertex itself.
         Return coordinates.Take(coordinates.Count - 1).ToArray()
     End Function

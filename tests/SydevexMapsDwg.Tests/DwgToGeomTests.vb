@@ -51,6 +51,11 @@ Public Class DwgToGeomTests
         Dim g = (New DwgToGeom).GetGeometry(Read(Add(pl)))
         ' Each exploded line contributes both ends, so inner vertices repeat.
         Assert.Equal("0,0 4,0 4,0 4,3", XYs(g))
+
+        ' A fitted segment with a bulge explodes into an arc, here a clockwise half circle.
+        Dim fitted As New Polyline2d(Poly2dType.FitCurvePoly, New Point3dCollection({New Point3d(0, 0, 0), New Point3d(10, 0, 0), New Point3d(20, 0, 0)}), 0, False, 0, 0, New DoubleCollection({-1, 0}))
+        Dim arcs = (New DwgToGeom With {.ArcMaxVertices = 3}).GetGeometry(Read(Add(fitted)))
+        Assert.Equal("0,0 5,5 10,0 10,0 20,0", XYs(arcs))
     End Sub
 
     <Fact>
