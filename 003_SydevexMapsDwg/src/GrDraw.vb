@@ -104,20 +104,20 @@ Public Module GrDraw
             ptFrom(0) = x
             ptFrom(1) = y
 
-            ptTo(0) = x + Math.Sin(size) * 1
-            ptTo(1) = y + Math.Cos(size) * 1
+            ptTo(0) = x + Math.Cos(size) * 1
+            ptTo(1) = y + Math.Sin(size) * 1
 
             acedGrDraw(ptFrom, ptTo, 2, 0)
 
             ' Each barb starts half a unit from the origin, 120 degrees off the shaft angle, and
             ' ends at the shaft tip.
-            ptFrom(0) = x + Math.Sin(size - Math.PI * 2 / 3) * 0.5
-            ptFrom(1) = y + Math.Cos(size - Math.PI * 2 / 3) * 0.5
+            ptFrom(0) = x + Math.Cos(size - Math.PI * 2 / 3) * 0.5
+            ptFrom(1) = y + Math.Sin(size - Math.PI * 2 / 3) * 0.5
 
             acedGrDraw(ptFrom, ptTo, 2, 0)
 
-            ptFrom(0) = x + Math.Sin(size + Math.PI * 2 / 3) * 0.5
-            ptFrom(1) = y + Math.Cos(size + Math.PI * 2 / 3) * 0.5
+            ptFrom(0) = x + Math.Cos(size + Math.PI * 2 / 3) * 0.5
+            ptFrom(1) = y + Math.Sin(size + Math.PI * 2 / 3) * 0.5
 
             acedGrDraw(ptFrom, ptTo, 2, 0)
         End Sub
