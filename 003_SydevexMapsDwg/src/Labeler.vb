@@ -71,8 +71,9 @@ Public Class Labeler
         Using trans As Transaction = Active.Database.TransactionManager.StartTransaction()
             Dim ms As BlockTable = CType(Active.Database.BlockTableId.GetObject(OpenMode.ForRead), BlockTable)
             If ms.Has(blockname) Then
+                Dim foundid As ObjectId = ms(blockname)
                 trans.Commit()
-                Return TrySetBlock(ms(blockname), attributetag)
+                Return TrySetBlock(foundid, attributetag)
             Else
                 trans.Commit()
                 Return False
