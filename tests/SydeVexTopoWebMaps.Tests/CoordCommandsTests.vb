@@ -209,6 +209,18 @@ Public Class CoordConvertTests
         Assert.Equal("GGRS87 / Greek Grid", Conv.SRSName("2100"))
         Assert.Equal(sheet.fName, Conv.SRSName(sheet.fName))
     End Sub
+
+    <Fact>
+    Public Sub LocalScaleFactorIsReadFromTheWktUnderAGreekCulture()
+        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("el-GR")
+        Try
+            ' EGSA87: scale 0.9996 on the meridian at 500 km, and 0.012311 × 0.2² more 200 km east.
+            Assert.Equal(0.9996 + 0.012311 * 0.04, Conv.LocalScaleFactor(New TwPoint(700000, 4200000), "2100"), 9)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Sub
 End Class
 
 ''' <summary>TwImageUtils.PolynomialTransform: an image resampled through a fit into a new file and image.</summary>

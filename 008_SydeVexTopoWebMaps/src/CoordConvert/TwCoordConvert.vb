@@ -120,19 +120,19 @@ Partial Public Class TwCoordConvert
                 Dim FEstr As String
                 Dim FE As Double
                 ' Reads the value between the comma after the parameter name and the next "]". For
-                ' example, PARAMETER["scale_factor",0.9996] gives 0.9996. The text is converted
-                ' using the current culture.
+                ' example, PARAMETER["scale_factor",0.9996] gives 0.9996. Both texts are converted
+                ' using the invariant culture.
                 If WKT.IndexOf("scale_factor") > 0 Then
                     Pos1 = WKT.IndexOf(",", WKT.IndexOf("scale_factor")) + 1
                     Pos2 = WKT.IndexOf("]", Pos1) - Pos1
-                    scalefactor = WKT.Substring(Pos1, Pos2)
+                    scalefactor = Double.Parse(WKT.Substring(Pos1, Pos2), System.Globalization.CultureInfo.InvariantCulture)
                 Else
                     Return 1
                 End If
                 If WKT.IndexOf("false_easting") > 0 Then
                     Pos1 = WKT.IndexOf(",", WKT.IndexOf("false_easting")) + 1
                     Pos2 = WKT.IndexOf("]", Pos1) - Pos1
-                    FE = WKT.Substring(Pos1, Pos2)
+                    FE = Double.Parse(WKT.Substring(Pos1, Pos2), System.Globalization.CultureInfo.InvariantCulture)
                 Else
                     Return 1
                 End If
