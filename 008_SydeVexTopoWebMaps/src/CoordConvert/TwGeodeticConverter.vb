@@ -315,11 +315,11 @@ err1:
                 End If
 
                 Exit Function
-' Failure returns GP rather than TPoint, after writing -999999999999 into TPoint.
+' Failure returns TPoint after writing -999999999999 into both coordinates.
 noshp:
                 TPoint.X = -999999999999
                 TPoint.Y = -999999999999
-                Return GP
+                Return TPoint
             End Function
 
             Public Function TransformEgsa2UTM3(ByVal TPoint As TwPoint, ByVal Zonh As Integer) As TwPoint
