@@ -375,6 +375,7 @@ Public Class TwSRSDistributions
     ''' <returns></returns>
     Public Function GetPins(ByVal minP As TwPoint, ByVal maxP As TwPoint, ByVal PointEPSG As String) As TwPinakida()
         Dim arpins As New ArrayList
+        Dim pinNames As New ArrayList
         ' Reversed extents are rejected before any transform.
         If maxP.X < minP.X Or maxP.Y < minP.Y Then Throw New Exception("Το μέγιστο σημείο πρέπει να είναι μεγαλύτερο από το ελάχιστο")
         Dim CrSys As String
@@ -418,10 +419,22 @@ Public Class TwSRSDistributions
         ' taken, so a box smaller than one sheet still yields a sheet.
         While True
 
-            arpins.Add(GetPin(curPoint, EPSGOrFX))
-            curPoint.Y += dy
+            Dim curPin As TwPinakida = GetPin(curPoint, CrSys)
+            If curPin Is Nothing OrElse Not pinNames.Contains(curPin.Name) Then
+                If curPin IsNot Nothing Then pinNames.Add(curPin.Name)
+                arpins.Add(curPin)
+            End If
+            If curPoint.Y < maxCrsP.Y And curPoint.Y + dy > maxCrsP.Y Then
+                curPoint.Y = maxCrsP.Y
+            Else
+                curPoint.Y += dy
+            End If
             If curPoint.Y > maxCrsP.Y Then
-                curPoint.X += dx
+                If curPoint.X < maxCrsP.X And curPoint.X + dx > maxCrsP.X Then
+                    curPoint.X = maxCrsP.X
+                Else
+                    curPoint.X += dx
+                End If
                 curPoint.Y = minCrsP.Y
                 If curPoint.X > maxCrsP.X Then
                     Exit While
