@@ -36,11 +36,16 @@ Public Class MyWmsLayer
     Public Function GetMap(Map As SharpMap.Map) As Image
         Connect()
         Dim Url1 As String = WmsLayer.GetRequestUrl(Map.Envelope, Map.Size)
-        Dim wc As WebClient = New WebClient()
-        wc.Credentials = New NetworkCredential(UserName, Password)
-        Dim FileName = System.IO.Path.GetTempFileName()
-        wc.DownloadFile(Url1 + "&" + AdditionalData, FileName)
-        Return System.Drawing.Image.FromFile(FileName)
+        Using wc As WebClient = New WebClient()
+            wc.Credentials = New NetworkCredential(UserName, Password)
+            Dim FileName = System.IO.Path.GetTempFileName()
+            Try
+                wc.DownloadFile(Url1 + "&" + AdditionalData, FileName)
+                Return System.Drawing.Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(FileName)))
+            Finally
+                System.IO.File.Delete(FileName)
+            End Try
+        End Using
     End Function
     Public Sub Connect()
 
