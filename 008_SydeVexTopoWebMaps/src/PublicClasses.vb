@@ -211,6 +211,9 @@ Public Class gdalConverter
             End If
 
         Catch
+            If System.IO.File.Exists(tmpOutFile) AndAlso Not System.IO.File.Exists(expectedOutFile) Then
+                System.IO.File.Move(tmpOutFile, expectedOutFile)
+            End If
             Return ""
         End Try
 
@@ -325,7 +328,7 @@ Public Class TwImageUtils
             timg.Picture.LockBits()
             Dim mainipf As PixelFormat = timg.Picture.PixelFormat
             Dim mainPalette As ColorPalette
-            If mainipf = 8 Then
+            If mainipf = Imaging.PixelFormat.Format8bppIndexed Then
                 mainPalette = timg.Picture.Palette
             End If
 
@@ -364,10 +367,13 @@ Public Class TwImageUtils
             Try
                 tempb = New TwLockBitmap(width, height, mainipf)
                 tempb.LockBits()
-                If mainipf = 8 Then
+                If mainipf = Imaging.PixelFormat.Format8bppIndexed Then
                     tempb.Palette = mainPalette
                 End If
             Catch ex As Teigha.Runtime.Exception
+                pm.Stop()
+                timg.Picture.UnlockBits()
+                timg.Dispose()
                 Return New TwImageProcessResult With {.Status = ImageProcessResultEnum.ResultCannotAlocateMemory}
             End Try
             '4. For each pixel of destination image
@@ -408,6 +414,7 @@ Public Class TwImageUtils
             tempb.UnlockBits()
             ''' 5. Save resample image
             tempb.SaveAs(newImageName)
+            tempb.Dispose()
             ' The image is saved before insertion because the insertion takes the file name.
             Dim objid As ObjectId = modAssist.InsertWebMap(newImageName, True, True, New Point2d(minx, miny), New Point2d(minx, maxy), New Point2d(maxx, miny))
             timg.Dispose()
