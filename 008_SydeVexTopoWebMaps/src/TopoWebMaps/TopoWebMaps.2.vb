@@ -1122,7 +1122,7 @@ Public Class TopoWebMaps
         Dim the_xml_file As String = Microsoft.VisualBasic.FileIO.FileSystem.GetTempFileName
         ' GetFeatureInfo over a 1 × 1 unit box at the point, rendered as 5 × 5 pixels and queried
         ' at pixel (1, 1). feature_count=200 lets up to 200 overlapping photos be returned.
-        webclient.DownloadFile("http://www1.okxe.gr/geoserver/wms/?request=GetFeatureInfo&service=WMS&version=1.3&layers=okxeairph&styles=&srs=EPSG%3A2100&format=image%2Fpng&bbox=" & bspt.X & "%2C" & bspt.Y & "%2C" & bspt.X + 1 & "%2C" & bspt.Y + 1 & "&width=5&height=5&query_layers=okxeairph&info_format=application%2Fvnd.ogc.gml&feature_count=200&x=1&y=1&exceptions=application%2Fvnd.ogc.se_xml", the_xml_file)
+        webclient.DownloadFile("http://www1.okxe.gr/geoserver/wms/?request=GetFeatureInfo&service=WMS&version=1.3&layers=okxeairph&styles=&srs=EPSG%3A2100&format=image%2Fpng&bbox=" & bspt.X.ToString(provider) & "%2C" & bspt.Y.ToString(provider) & "%2C" & (bspt.X + 1).ToString(provider) & "%2C" & (bspt.Y + 1).ToString(provider) & "&width=5&height=5&query_layers=okxeairph&info_format=application%2Fvnd.ogc.gml&feature_count=200&x=1&y=1&exceptions=application%2Fvnd.ogc.se_xml", the_xml_file)
         Dim kmlutils As New TwKmlUtils.TwKmlUtils(2100)
         Dim airPhotos As SortedList(Of String, Point3dCollection) = kmlutils.GetGmlAirphotos(the_xml_file)
 
@@ -1212,7 +1212,7 @@ Public Class TopoWebMaps
         If My.Settings.kmlOutText Then
             our_filter = our_filter & "TEXT,MTEXT,"
         End If
-        If our_filter <> "" Then our_filter.Remove(our_filter.Length - 2)
+        If our_filter <> "" Then our_filter = our_filter.Remove(our_filter.Length - 1)
         filterlist = New TypedValue(0) {New TypedValue(CInt(DxfCode.Start), our_filter)}
         Dim selfilter = New SelectionFilter(filterlist)
         Dim promptSelection As New PromptSelectionOptions
@@ -1678,7 +1678,7 @@ Public Class TopoWebMaps
         Dim thePoint As New TwPoint
         Dim zZoom As Integer
         Try
-            GetUrlPointAndZoom(urlstring, thePoint, GetViewZoom())
+            GetUrlPointAndZoom(urlstring, thePoint, zZoom)
         Catch
             Dim promptString As New PromptStringOptions(vbLf & "Επικολήστε (paste) το URL του χάρτη στη θέση του οποίου θέλετε να μεταβείτε")
             Dim sres As PromptResult = ed.GetString(promptString)
@@ -1713,9 +1713,10 @@ Public Class TopoWebMaps
         Dim newpos As New TwPoint
         Dim newpos2 As New TwPoint
         newpos.X = thePoint.X : newpos.Y = thePoint.Y - scale / 15 : newpos2.X = thePoint.X : newpos2.Y = thePoint.Y + scale / 15
+        GrDraw(newpos.Coordinates, newpos2.Coordinates, 2, 0)
         newpos.X = thePoint.X - scale / 15 : newpos.Y = thePoint.Y : newpos2.X = thePoint.X + scale / 15 : newpos2.Y = thePoint.Y
-        ' GrDraw gets one segment running from scale / 15 left of the point to scale / 15 right of
-        ' it, about 325.8 units each side at zoom 15.
+        ' The second GrDraw gets the segment running from scale / 15 left of the point to scale / 15
+        ' right of it, about 325.8 units each side at zoom 15.
         GrDraw(newpos.Coordinates, newpos2.Coordinates, 2, 0)
         ed.WriteMessage(vbLf & "Η μετάβαση στο σημείο με συντεταγμένες " & thePoint.X.ToString("#0.000") & "," & thePoint.Y.ToString & " στο τρέχον σύστημα προβολής ολοκληρώθηκε")
     End Sub
@@ -1770,9 +1771,9 @@ Public Class TopoWebMaps
         End Select
         If My.Settings.SetPin Then
             ' Y, after conversion to EPSG 4326, is written before X in these URLs.
-            Process.Start("http://maps.bing.com/?cp=" & bspt.Y & "~" & bspt.X & "&lvl=" & scale & "&style=" & maptype & "&rtp=pos." & bspt.Y & "_" & bspt.X)
+            Process.Start("http://maps.bing.com/?cp=" & bspt.Y.ToString(provider) & "~" & bspt.X.ToString(provider) & "&lvl=" & scale & "&style=" & maptype & "&rtp=pos." & bspt.Y.ToString(provider) & "_" & bspt.X.ToString(provider))
         Else
-            Process.Start("http://maps.bing.com/?cp=" & bspt.Y & "~" & bspt.X & "&lvl=" & scale & "&style=" & maptype)
+            Process.Start("http://maps.bing.com/?cp=" & bspt.Y.ToString(provider) & "~" & bspt.X.ToString(provider) & "&lvl=" & scale & "&style=" & maptype)
         End If
         My.Settings.Save()
     End Sub
@@ -1842,7 +1843,7 @@ Public Class TopoWebMaps
             End Select
         End While
 
-        If scale > 15 And My.Settings.GoogleStyle = "t" Then scale = 15
+        If scale > 15 And My.Settings.GoogleStyle = "Terrain" Then scale = 15
         bspt = TwConv.TransformTo(bspt, TwEPSG, 4326)
         Dim maptype As String
         Select Case My.Settings.GoogleStyle
@@ -1855,9 +1856,9 @@ Public Class TopoWebMaps
         End Select
         ' q= marks the place with a pin, while ll= only centres the map.
         If My.Settings.SetPin Then
-            Process.Start("http://maps.google.com/?q=" & bspt.Y & "," & bspt.X & "&t=" & maptype & "&z=" & scale)
+            Process.Start("http://maps.google.com/?q=" & bspt.Y.ToString(provider) & "," & bspt.X.ToString(provider) & "&t=" & maptype & "&z=" & scale)
         Else
-            Process.Start("http://maps.google.com/?ll=" & bspt.Y & "," & bspt.X & "&t=" & maptype & "&z=" & scale)
+            Process.Start("http://maps.google.com/?ll=" & bspt.Y.ToString(provider) & "," & bspt.X.ToString(provider) & "&t=" & maptype & "&z=" & scale)
         End If
         My.Settings.Save()
     End Sub
@@ -1899,7 +1900,7 @@ Public Class TopoWebMaps
         ' The map type is the first letter of the stored style, lower-cased: "Hybrid" gives "h".
         Dim mapType As String = My.Settings.YahooStyle.Substring(0, 1).ToLower
         If scale > 20 Then scale = 20
-        Process.Start("http://maps.yahoo.com/#lat=" & bspt.Y & "&lon=" & bspt.X & "&zoom=" & scale & "&mvt=" & mapType & "&trf=0")
+        Process.Start("http://maps.yahoo.com/#lat=" & bspt.Y.ToString(provider) & "&lon=" & bspt.X.ToString(provider) & "&zoom=" & scale & "&mvt=" & mapType & "&trf=0")
         My.Settings.Save()
     End Sub
     <CommandMethod("TwSetWMPoint")> _
@@ -1930,7 +1931,7 @@ Public Class TopoWebMaps
         End While
         TPnt = TwConv.TransformTo(TPnt, TwEPSG, 4326)
 
-        Process.Start("http://www.wikimapia.org/#lat=" & TPnt.Y & "&lon=" & TPnt.X & "&z=" & zoom & "&l=14&m=b")
+        Process.Start("http://www.wikimapia.org/#lat=" & TPnt.Y.ToString(provider) & "&lon=" & TPnt.X.ToString(provider) & "&z=" & zoom & "&l=14&m=b")
     End Sub
 
     ''' <summary>
@@ -2118,18 +2119,21 @@ Public Class TopoWebMaps
                 ' Other formats are re-encoded from the temporary tif through System.Drawing. The
                 ' loaded image keeps that file open until Dispose.
                 Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(merged_file)
-                If ext_save = ".tif" Then
-                    File.Move(merged_file, fdlg.FileName)
-                ElseIf ext_save = ".jpg" Then
-                    img.Save(fdlg.FileName, ImageFormat.Jpeg)
-                ElseIf ext_save = ".bmp" Then
-                    img.Save(fdlg.FileName, ImageFormat.Bmp)
-                ElseIf ext_save = ".png" Then
-                    img.Save(fdlg.FileName, ImageFormat.Png)
-                Else
-                    Throw New NotSupportedException("Image format not supported")
-                End If
-                img.Dispose()
+                Try
+                    If ext_save = ".tif" Then
+                        File.Move(merged_file, fdlg.FileName)
+                    ElseIf ext_save = ".jpg" Then
+                        img.Save(fdlg.FileName, ImageFormat.Jpeg)
+                    ElseIf ext_save = ".bmp" Then
+                        img.Save(fdlg.FileName, ImageFormat.Bmp)
+                    ElseIf ext_save = ".png" Then
+                        img.Save(fdlg.FileName, ImageFormat.Png)
+                    Else
+                        Throw New NotSupportedException("Image format not supported")
+                    End If
+                Finally
+                    img.Dispose()
+                End Try
                 img = Nothing
             End If
 
