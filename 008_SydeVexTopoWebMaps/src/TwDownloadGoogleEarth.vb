@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Globalization
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports System.Windows.Forms
@@ -60,8 +61,10 @@ Class TwDownloadGoogleEarth
             GECameraInfo.Tilt = 0
 
             ' The screenshot must come after all tiles are loaded, or it captures a half-drawn
-            ' view. There is no timeout, so this waits as long as streaming stays below 100.
+            ' view. If streaming stays below 100 for a minute, the capture gives up and returns False.
+            Dim swStream = System.Diagnostics.Stopwatch.StartNew()
             While (GE.StreamingProgressPercentage <> 100)
+                If swStream.ElapsedMilliseconds > 60000 Then Return False
                 System.Threading.Thread.Sleep(200)
             End While
             System.Threading.Thread.Sleep(1500)
@@ -157,7 +160,9 @@ Class TwDownloadGoogleEarth
 
             ' Only this call applies the edited camera to the viewer.
             GE.SetCamera(GECameraInfo, 5)
+            Dim swStream = System.Diagnostics.Stopwatch.StartNew()
             While (GE.StreamingProgressPercentage <> 100)
+                If swStream.ElapsedMilliseconds > 60000 Then Return False
                 System.Threading.Thread.Sleep(200)
             End While
             System.Threading.Thread.Sleep(1500)
@@ -232,9 +237,9 @@ Class TwDownloadGoogleEarth
             kmlstring = My.Settings.kmlView
         End If
 
-        kmlstring = kmlstring.Replace("[lat]", p2.Y)
-        kmlstring = kmlstring.Replace("[lon]", p2.X)
-        kmlstring = kmlstring.Replace("[range]", h)
+        kmlstring = kmlstring.Replace("[lat]", Convert.ToString(p2.Y, CultureInfo.InvariantCulture))
+        kmlstring = kmlstring.Replace("[lon]", Convert.ToString(p2.X, CultureInfo.InvariantCulture))
+        kmlstring = kmlstring.Replace("[range]", Convert.ToString(h, CultureInfo.InvariantCulture))
 
         ' A new file name on each call keeps earlier views from being overwritten.
         Dim fileName = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString & ".kml")
@@ -262,8 +267,8 @@ Class TwDownloadGoogleEarth
         ' pause, adds the street-view heading.
         Dim kmlstring As String = My.Settings.kmlProSV
 
-        kmlstring = kmlstring.Replace("[lat]", p2.Y)
-        kmlstring = kmlstring.Replace("[lon]", p2.X)
+        kmlstring = kmlstring.Replace("[lat]", Convert.ToString(p2.Y, CultureInfo.InvariantCulture))
+        kmlstring = kmlstring.Replace("[lon]", Convert.ToString(p2.X, CultureInfo.InvariantCulture))
 
         Dim fileName As String = Path.GetTempPath
         ' A fixed name, so each call replaces the previous file.
@@ -288,10 +293,10 @@ Class TwDownloadGoogleEarth
         fileName &= Path.DirectorySeparatorChar & "twm_sv.kml"
         kmlstring = My.Settings.kmlSV
 
-        kmlstring = kmlstring.Replace("[lat]", p2.Y)
-        kmlstring = kmlstring.Replace("[lon]", p2.X)
+        kmlstring = kmlstring.Replace("[lat]", Convert.ToString(p2.Y, CultureInfo.InvariantCulture))
+        kmlstring = kmlstring.Replace("[lon]", Convert.ToString(p2.X, CultureInfo.InvariantCulture))
         ' The heading is the azimuth from pPoint towards direction, in degrees.
-        kmlstring = kmlstring.Replace("[head]", RadToDeg(p2.Azimouth(p), True))
+        kmlstring = kmlstring.Replace("[head]", Convert.ToString(RadToDeg(p2.Azimouth(p), True), CultureInfo.InvariantCulture))
         Dim tw2 As New IO.StreamWriter(fileName)
         tw2.Write(kmlstring)
         tw2.Close()
@@ -375,6 +380,7 @@ Class TwDownloadGoogleEarth
         GECameraInfo.Azimuth = 0
         GECameraInfo.Tilt = 0
         GECameraInfo.Range = w
+        GE.SetCamera(GECameraInfo, 5)
 
     End Sub
 

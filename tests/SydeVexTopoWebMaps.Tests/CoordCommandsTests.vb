@@ -416,6 +416,15 @@ Public Class CoordCommandTests
         Assert.Equal({"twm.kml", "twm_sv.kml"}, files.Skip(1).Select(Function(f) Path.GetFileName(f)))
         Assert.Equal(37.9755, num(File.ReadAllText(files(1)), "latitude"), 6)
         Assert.InRange(num(File.ReadAllText(files(2)), "heading"), 89.0, 91.0)
+        ' A comma-decimal culture, as the Greek one, still writes the numbers with a dot.
+        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("el-GR")
+        Try
+            ge.SetGoogleCoords(New Point3d(476558.709, 4202841.942, 0))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+        Assert.Equal(23.7348, num(File.ReadAllText(Opened(4)(3)), "longitude"), 6)
     End Sub
 
     <Fact>
