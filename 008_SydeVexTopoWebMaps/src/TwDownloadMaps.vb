@@ -314,10 +314,11 @@ Class TwDownloadMaps
                             bRes = tmpObj.GetMapImage(curDb, curPoint, getScale, ImgPath, ShowImage, UniformScale, ImageSaveGeoref)
                         End If
                         If Not bRes Then
+                            ProgressTelper.Stop()
                             ' ImgCounter equals FileCounter + k - 1 at the k-th download. This
-                            ' branch therefore needs at least two earlier images, and with only
-                            ' one the run aborts without asking.
-                            If ImgCounter > FileCounter + 1 Then
+                            ' branch therefore needs at least one earlier image, and with none
+                            ' the run aborts without asking.
+                            If ImgCounter > FileCounter Then
                                 If MsgBox("Παρουσιάστηκε πρόβλημα κατά τη λήψη και την αποθήκευση των screenshot. Βεβαιωθείτε ότι έχετε δικαίωμα εγγραφής στο directory που έχετε επιλέξει, υπάρχει σύνδεση στο διαδίκτυο και ξαναδοκιμάστε. Θέλετε τα screenshot που έχουν ήδη ληφθεί να εισαχθούν στο σχέδιο;", vbYesNo + vbInformation) = vbYes Then
                                     ' Committing keeps the images already inserted even though the
                                     ' run stops here.
