@@ -26,12 +26,12 @@ Class TwDownloadSMT
     Public Sub SetScale(Scale As Double)
 
         ' The Long assignment rounds. Scale 100000 gives about 12.2, so 12. Scale 1000 gives about
-        ' 19.2, clamped to 17. This lower bound is 12, while the download and centre methods use
-        ' 11, so scale 1,000,000 (about 9.8) gives 12 here but 11 there.
+        ' 19.2, clamped to 17. The lower bound is 11 and smtMaxZoom applies, as in the download.
         ZoomScale = 37.51219585 * Scale ^ (-0.09726271)
 
         If ZoomScale > 17 Then ZoomScale = 17
-        If ZoomScale < 12 Then ZoomScale = 12
+        If ZoomScale < 11 Then ZoomScale = 11
+        If ZoomScale > smtMaxZoom Then ZoomScale = smtMaxZoom
 
         My_MapWidth = tile2lon(lon2tilex(23, ZoomScale) + (ImageTileWidth / 2), ZoomScale) - tile2lon(lon2tilex(23, ZoomScale) - (ImageTileWidth / 2), ZoomScale)
         My_MapHeight = tile2lat(lat2tiley(35, ZoomScale) - (ImageTileHeight / 2), ZoomScale) - tile2lat(lat2tiley(35, ZoomScale) + (ImageTileHeight / 2), ZoomScale)
@@ -52,6 +52,7 @@ Class TwDownloadSMT
 
         If ZoomScale > 17 Then ZoomScale = 17
         If ZoomScale < 11 Then ZoomScale = 11
+        If ZoomScale > smtMaxZoom Then ZoomScale = smtMaxZoom
 
         ' Int floors the fractional tile coordinates to the containing tile.
         Dim imagPoint As New TwPoint(Int(lon2tilex(pPoint.X, ZoomScale)), Int(lat2tiley(pPoint.Y, ZoomScale)))
@@ -108,6 +109,8 @@ Class TwDownloadSMT
             wc.DownloadFile(file, ImageFileName)
         Catch
             Return False
+        Finally
+            wc.Dispose()
         End Try
 
         Using tr As Transaction = db.TransactionManager.StartTransaction
