@@ -194,6 +194,7 @@ Class TwDownloadWMS
 
                 ' Always written as JPEG, whatever the file extension.
                 ebm.Save(ImageFileName, Imaging.ImageFormat.Jpeg)
+                ebm.Dispose()
 
                 ' Pauses 12 to 30 seconds, because only values above 0.4 are kept and these are
                 ' multiplied by 30000 ms.
