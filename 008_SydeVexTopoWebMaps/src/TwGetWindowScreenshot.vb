@@ -117,10 +117,14 @@ Friend Class TwGetWindowScreenshot
         ReleaseDC(WndHandle, hWndDC)
 
         'CONVERT TO IMAGE
-        Image.FromHbitmap(hBMP).Save(SavePath, System.Drawing.Imaging.ImageFormat.Jpeg)
-
-        'DELETE THE BITMAP CREATED
-        DeleteObject(hBMP)
+        Try
+            Using bmpImage As Image = Image.FromHbitmap(hBMP)
+                bmpImage.Save(SavePath, System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
+        Finally
+            'DELETE THE BITMAP CREATED
+            DeleteObject(hBMP)
+        End Try
 
     End Sub
 
