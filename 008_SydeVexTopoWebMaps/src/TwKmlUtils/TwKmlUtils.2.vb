@@ -75,7 +75,9 @@ Namespace TwKmlUtils
                             CoorP.X = p3d.X : CoorP.Y = p3d.Y
                             CoorPt = TwConv.TransformTo(CoorP, TwEPSG, fileEPSG)
                             p3d = New Point3d(CoorPt.X, CoorPt.Y, p3d.Z)
-                            p3dcText &= p3d.X & "," & p3d.Y & "," & p3d.Z & " "
+                            p3dcText &= p3d.X.ToString("R", System.Globalization.CultureInfo.InvariantCulture) & "," &
+                                p3d.Y.ToString("R", System.Globalization.CultureInfo.InvariantCulture) & "," &
+                                p3d.Z.ToString("R", System.Globalization.CultureInfo.InvariantCulture) & " "
                         Next
                         p3dcText = p3dcText.Remove(p3dcText.Length - 1, 1)
                         Geometry = New XElement("LineString", New XElement("coordinates", p3dcText))
@@ -88,7 +90,7 @@ Namespace TwKmlUtils
                             CoorP = New TwPoint(ent.position.x, ent.position.y, ent.position.z)
                         End If
                         CoorPt = TwConv.TransformTo(CoorP, TwEPSG, fileEPSG)
-                        p3dcText = CoorPt.X & "," & CoorPt.Y & "," & IIf(ReadZ, CoorP.Z, 0)
+                        p3dcText = CoorPt.X.ToString("R", System.Globalization.CultureInfo.InvariantCulture) & "," & CoorPt.Y.ToString("R", System.Globalization.CultureInfo.InvariantCulture) & "," & Convert.ToString(IIf(ReadZ, CoorP.Z, 0), System.Globalization.CultureInfo.InvariantCulture)
                         defStyle.ShowPin = True
                         Select Case TypeName(obj)
                             Case "DBText"
@@ -134,7 +136,9 @@ Namespace TwKmlUtils
                     Using zip As ZipFile = ZipFile.Read(kmlFileName)
                         zip.ExtractAll(FileIO.SpecialDirectories.Temp, ExtractExistingFileAction.OverwriteSilently)
                         For Each s As String In zip.EntryFileNames
-                            strstreamKml = New StreamReader(FileIO.SpecialDirectories.Temp & "\" & s)
+                            If strstreamKml Is Nothing AndAlso s.ToLower.EndsWith(".kml") Then
+                                strstreamKml = New StreamReader(FileIO.SpecialDirectories.Temp & "\" & s)
+                            End If
                         Next
                     End Using
                 End If
@@ -142,9 +146,10 @@ Namespace TwKmlUtils
                 strstreamKml = New StreamReader(kmlFileName)
             End If
             Dim sXML As String = strstreamKml.ReadToEnd()
+            strstreamKml.Close()
             ' umbenennen der Namespaces - mit Microsofts Import nicht zu bewältigen
             Dim kmlPos = sXML.IndexOf("<kml")
-            If kmlPos > 0 Then
+            If kmlPos >= 0 Then
                 Dim closePos As Integer = sXML.IndexOf(">", kmlPos)
                 Dim i = kmlPos
                 While sXML.IndexOf("xmlns:", i + 1) > 0
@@ -170,7 +175,7 @@ Namespace TwKmlUtils
         End Sub
 
         Public Function GetGmlAirphotos(ByVal gmlFileName As String) As SortedList(Of String, Point3dCollection)
-            Dim sXML As String = New StreamReader(gmlFileName).ReadToEnd()
+            Dim sXML As String = System.IO.File.ReadAllText(gmlFileName)
             ' umbenennen der Namespaces - mit Microsofts Import nicht zu bewältigen
             Dim gmlPos = sXML.IndexOf("<wfs:FeatureCollection")
             If gmlPos > 0 Then
@@ -205,7 +210,7 @@ Namespace TwKmlUtils
                     s.SetPointColor(XDocumentHelper.GetValue(Style, "IconStyle/color", ""))
                     s.SetLineColor(XDocumentHelper.GetValue(Style, "LineStyle/color", ""))
                     Dim widte = XDocumentHelper.GetValue(Style, "LineStyle/width", "")
-                    If widte <> "" Then s.LineWidth = CDbl(widte)
+                    If widte <> "" Then s.LineWidth = Double.Parse(widte, System.Globalization.CultureInfo.InvariantCulture)
                     Styles.Add(s.Id, s)
 
                 End If
@@ -222,7 +227,7 @@ Namespace TwKmlUtils
                 s.LineWeight = CurrentStyle.LineWeight
                 s.LineColor = CurrentStyle.LineColor
                 s.PointColor = CurrentStyle.PointColor
-                Styles.Add(s.Id, s)
+                If s.Id <> "" Then Styles.Add(s.Id, s)
 
             Next
         End Sub
@@ -254,7 +259,7 @@ Namespace TwKmlUtils
                                     s.SetPointColor(XDocumentHelper.GetValue(elem, "IconStyle/color", ""))
                                     s.SetLineColor(XDocumentHelper.GetValue(elem, "LineStyle/color", ""))
                                     Dim widte = XDocumentHelper.GetValue(elem, "LineStyle/width", "")
-                                    If widte <> "" Then s.LineWidth = CDbl(widte)
+                                    If widte <> "" Then s.LineWidth = Double.Parse(widte, System.Globalization.CultureInfo.InvariantCulture)
                                     CurrentStyle = s
                                 End If
                             Case "StyleMap"
@@ -266,7 +271,7 @@ Namespace TwKmlUtils
                                     s.LineWeight = CurrentStyle.LineWeight
                                     s.LineColor = CurrentStyle.LineColor
                                     s.PointColor = CurrentStyle.PointColor
-                                    Styles.Add(s.Id, s)
+                                    Styles(If(s.Id, "")) = s
                                     CurrentStyle = s
                                 End If
                             Case "styleUrl"
@@ -291,8 +296,8 @@ Namespace TwKmlUtils
                                 End If
                             Case "Point"
                                 Dim p = XDocumentHelper.GetValue(elem, "coordinates", "").Split(",")
-                                CoorP.X = CDbl(p(0))
-                                CoorP.Y = CDbl(p(1))
+                                CoorP.X = Double.Parse(p(0), System.Globalization.CultureInfo.InvariantCulture)
+                                CoorP.Y = Double.Parse(p(1), System.Globalization.CultureInfo.InvariantCulture)
                                 CoorPt = TwConv.TransformTo(CoorP, fileEPSG, TwEPSG)
                                 Dim Kreis As Entity
                                 If TextVsPoint Then
@@ -301,7 +306,7 @@ Namespace TwKmlUtils
                                 Else
                                     Kreis = New DBPoint(New Point3d(CoorPt.X, CoorPt.Y, 0))
                                 End If
-                                Kreis.Color = CurrentStyle.PointColor
+                                If CurrentStyle IsNot Nothing Then Kreis.Color = CurrentStyle.PointColor
                                 btr.AppendEntity(Kreis)
                                 tr.AddNewlyCreatedDBObject(Kreis, True)
                                 If Group IsNot Nothing Then Group.Append(Kreis.ObjectId)
@@ -312,8 +317,8 @@ Namespace TwKmlUtils
                                 For i As Int64 = 0 To o.Count - 1
                                     Dim p = o(i).Split(",")
                                     If p.Count >= 2 Then
-                                        CoorP.X = CDbl(p(0))
-                                        CoorP.Y = CDbl(p(1))
+                                        CoorP.X = Double.Parse(p(0), System.Globalization.CultureInfo.InvariantCulture)
+                                        CoorP.Y = Double.Parse(p(1), System.Globalization.CultureInfo.InvariantCulture)
                                         CoorPt = TwConv.TransformTo(CoorP, fileEPSG, TwEPSG)
                                         Dim P3D As Point3d
                                         If p.Count = 2 Then
@@ -323,8 +328,8 @@ Namespace TwKmlUtils
                                                 ' kml-Datei mit ungültigen Höhen wg Geomdsm Level 1 auf 0 setzen
                                                 p(2) = 0
                                             End If
-                                            P3D = New Point3d(CoorPt.X, CoorPt.Y, CDbl(p(2)))
-                                            If CDbl(p(2)) <> 0 Then Z = True
+                                            P3D = New Point3d(CoorPt.X, CoorPt.Y, Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture))
+                                            If Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture) <> 0 Then Z = True
                                         End If
                                         p3dc.Add(P3D)
 
@@ -345,10 +350,15 @@ Namespace TwKmlUtils
                                 Else
                                     myPoly = New Line(p3dc(0), p3dc(1))
                                 End If
-                                myPoly.Color = CurrentStyle.LineColor
+                                If CurrentStyle IsNot Nothing Then myPoly.Color = CurrentStyle.LineColor
                                 btr.AppendEntity(myPoly)
-                                If WeightVsWidth Then myPoly.LineWeight = CurrentStyle.LineWeight _
-                                Else TryCast(myPoly, Polyline).ConstantWidth = CurrentStyle.LineWidth
+                                If CurrentStyle IsNot Nothing Then
+                                    If WeightVsWidth Then
+                                        myPoly.LineWeight = CurrentStyle.LineWeight
+                                    ElseIf TypeOf myPoly Is Polyline Then
+                                        DirectCast(myPoly, Polyline).ConstantWidth = CurrentStyle.LineWidth
+                                    End If
+                                End If
 
                                 tr.AddNewlyCreatedDBObject(myPoly, True)
                                 If Group IsNot Nothing Then Group.Append(myPoly.ObjectId)
@@ -359,8 +369,8 @@ Namespace TwKmlUtils
                                 For i As Int64 = 0 To o.Count - 1
                                     Dim p = o(i).Split(",")
                                     If p.Count >= 2 Then
-                                        CoorP.X = CDbl(p(0))
-                                        CoorP.Y = CDbl(p(1))
+                                        CoorP.X = Double.Parse(p(0), System.Globalization.CultureInfo.InvariantCulture)
+                                        CoorP.Y = Double.Parse(p(1), System.Globalization.CultureInfo.InvariantCulture)
                                         CoorPt = TwConv.TransformTo(CoorP, fileEPSG, TwEPSG)
                                         Dim P3D As Point3d
                                         If p.Count = 2 Then
@@ -370,8 +380,8 @@ Namespace TwKmlUtils
                                                 ' kml-Datei mit ungültigen Höhen wg Geomdsm Level 1 auf 0 setzen
                                                 p(2) = 0
                                             End If
-                                            P3D = New Point3d(CoorPt.X, CoorPt.Y, CDbl(p(2)))
-                                            If CDbl(p(2)) <> 0 Then Z = True
+                                            P3D = New Point3d(CoorPt.X, CoorPt.Y, Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture))
+                                            If Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture) <> 0 Then Z = True
                                         End If
                                         p3dc.Add(P3D)
 
@@ -391,14 +401,17 @@ Namespace TwKmlUtils
                                 btr.AppendEntity(myPoly)
                                 If CurrentStyle IsNot Nothing Then
                                     myPoly.Color = CurrentStyle.LineColor
-                                    If WeightVsWidth Then myPoly.LineWeight = CurrentStyle.LineWeight _
-                                    Else TryCast(myPoly, Polyline).ConstantWidth = CurrentStyle.LineWidth
+                                    If WeightVsWidth Then
+                                        myPoly.LineWeight = CurrentStyle.LineWeight
+                                    ElseIf TypeOf myPoly Is Polyline Then
+                                        DirectCast(myPoly, Polyline).ConstantWidth = CurrentStyle.LineWidth
+                                    End If
                                 End If
 
                                 tr.AddNewlyCreatedDBObject(myPoly, True)
                                 If Group IsNot Nothing Then Group.Append(myPoly.ObjectId)
                             Case Else
-                                RecursiveGetKmlObjects(db, elem, LineColor, LineWidth, PointColor, PolyColor, Nothing)
+                                RecursiveGetKmlObjects(db, elem, LineColor, LineWidth, PointColor, PolyColor, Group)
                         End Select
 
                     Next
@@ -424,8 +437,8 @@ Namespace TwKmlUtils
                                     For i As Int64 = 0 To o.Count - 1
                                         Dim p = o(i).Split(",")
                                         If p.Count >= 2 Then
-                                            CoorP.X = CDbl(p(0))
-                                            CoorP.Y = CDbl(p(1))
+                                            CoorP.X = Double.Parse(p(0), System.Globalization.CultureInfo.InvariantCulture)
+                                            CoorP.Y = Double.Parse(p(1), System.Globalization.CultureInfo.InvariantCulture)
                                             CoorPt = TwConv.TransformTo(CoorP, fileEPSG, TwEPSG)
                                             Dim P3D As Point3d
                                             If p.Count = 2 Then
@@ -435,8 +448,8 @@ Namespace TwKmlUtils
                                                     ' kml-Datei mit ungültigen Höhen wg Geomdsm Level 1 auf 0 setzen
                                                     p(2) = 0
                                                 End If
-                                                P3D = New Point3d(CoorPt.X, CoorPt.Y, CDbl(p(2)))
-                                                If CDbl(p(2)) <> 0 Then Z = True
+                                                P3D = New Point3d(CoorPt.X, CoorPt.Y, Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture))
+                                                If Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture) <> 0 Then Z = True
                                             End If
                                             p3dc.Add(P3D)
 
