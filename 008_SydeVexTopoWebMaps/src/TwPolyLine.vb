@@ -46,6 +46,7 @@ Public Class TwPolyline
         For Each pk In CollOfPoints
             AddPoint(TwConv.TransformTo(pk, EPSG, toEPSG))
         Next pk
+        EPSG = toEPSG
     End Sub
     'Area of polygon
     Public ReadOnly Property Area() As Double
