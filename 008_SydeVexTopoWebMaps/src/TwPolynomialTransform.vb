@@ -111,6 +111,7 @@ Public Class TwPolynomialTransform
             ' MaxGrade is reported as a format error.
             Me.Grade = g
         Catch ex As Exception
+            r.Close()
             Throw New Exception("Η μορφή του αρχείου μετασχηματισμού δεν αναγνωρίζεται")
         End Try
     End Sub
