@@ -57,12 +57,13 @@ Friend Class TwXyz
         ' _map.Envelope, not from the argument.
         _map.ZoomToBox(envelope)
         Try
-            Dim bmp As Bitmap = GeMapPicture()
-            If bmp Is Nothing Then
-                Return False
-            End If
-            ' Saved as PNG whatever the file name says; the point overload saves JPEG.
-            bmp.Save(ImageFileName, ImageFormat.Png)
+            Using bmp As Bitmap = GeMapPicture()
+                If bmp Is Nothing Then
+                    Return False
+                End If
+                ' Saved as PNG whatever the file name says; the point overload saves JPEG.
+                bmp.Save(ImageFileName, ImageFormat.Png)
+            End Using
             ' Address bug .... white map image
             InsertMap(db, ImageFileName, ShowImage, UniformScale, ImageSaveGeoref)
 
@@ -82,12 +83,13 @@ Friend Class TwXyz
     ''' <returns>True if successfully downloaded and false otherwise</returns>
     Public Function GetMapImage(db As Database, pPoint As TwPoint, scale As Double, ImageFileName As String, ShowImage As Boolean, UniformScale As Boolean, ImageSaveGeoref As Boolean) As Boolean Implements ITwMap.GetMapImage
         Try
-            Dim bmp As Bitmap = GetMapPicture(scale, pPoint)
-            If bmp Is Nothing Then
-                Return False
-            End If
+            Using bmp As Bitmap = GetMapPicture(scale, pPoint)
+                If bmp Is Nothing Then
+                    Return False
+                End If
 
-            bmp.Save(ImageFileName, ImageFormat.Jpeg)
+                bmp.Save(ImageFileName, ImageFormat.Jpeg)
+            End Using
             ' Address bug .... white map image
             InsertMap(db, ImageFileName, ShowImage, UniformScale, ImageSaveGeoref)
         Catch ex As System.Exception
