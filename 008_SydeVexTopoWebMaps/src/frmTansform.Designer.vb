@@ -121,6 +121,7 @@ Partial Class frmTansform
         Me.Column2.HeaderText = ""
         Me.Column2.Name = "Column2"
         Me.Column2.Text = "..."
+        Me.Column2.UseColumnTextForButtonValue = True
         Me.Column2.Width = 20
         '
         'xError
