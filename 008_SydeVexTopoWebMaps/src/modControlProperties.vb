@@ -203,8 +203,9 @@ Module modControlProperties
         n.AppendChild(rows)
         For Each row As DataGridViewRow In c.Rows
             ' The text of the first cell becomes the element name, with spaces turned into
-            ' underscores. Restoring puts the element name back as is, so underscores remain.
-            Dim rowName As XmlNode = l.OwnerDocument.CreateElement(row.Cells(0).Value.ToString.Replace(" ", "_"))
+            ' underscores. Restoring decodes the element name, but underscores remain.
+            If row.IsNewRow OrElse row.Cells(0).Value Is Nothing OrElse row.Cells(0).Value.ToString = "" Then Continue For
+            Dim rowName As XmlNode = l.OwnerDocument.CreateElement(XmlConvert.EncodeLocalName(row.Cells(0).Value.ToString.Replace(" ", "_")))
             rows.AppendChild(rowName)
             Dim rowVisible As XmlNode = l.OwnerDocument.CreateElement("visible")
             rowVisible.InnerText = CStr(row.Cells(1).Value)
@@ -227,17 +228,18 @@ Module modControlProperties
         ' document element.
         l.AppendChild(e)
 
-        e.AppendChild(GetControlValue(e, "WindowState", CInt(c.WindowState)))
+        Dim b As Rectangle = If(c.WindowState = FormWindowState.Minimized, c.RestoreBounds, c.Bounds)
+        e.AppendChild(GetControlValue(e, "WindowState", CInt(If(c.WindowState = FormWindowState.Minimized, FormWindowState.Normal, c.WindowState))))
 
         Dim s As XmlNode = l.CreateElement("Size")
         e.AppendChild(s)
-        s.AppendChild(GetControlValue(e, "Width", c.Size.Width))
-        s.AppendChild(GetControlValue(e, "Height", c.Size.Height))
+        s.AppendChild(GetControlValue(e, "Width", b.Width))
+        s.AppendChild(GetControlValue(e, "Height", b.Height))
 
         s = l.CreateElement("Location")
         e.AppendChild(s)
-        s.AppendChild(GetControlValue(e, "X", c.Location.X))
-        s.AppendChild(GetControlValue(e, "Y", c.Location.Y))
+        s.AppendChild(GetControlValue(e, "X", b.X))
+        s.AppendChild(GetControlValue(e, "Y", b.Y))
 
         Return e
     End Function
@@ -399,9 +401,8 @@ Module modControlProperties
 
         End If
 
-        ' This sits outside the excluded check, so a grid's columns and rows are saved even when
-        ' the grid is listed in excludes.
-        If TypeOf c Is DataGridView Then n = GetControlValue(l, DirectCast(c, DataGridView), excluded)
+        ' A grid's columns and rows are saved only when the grid is not listed in excludes.
+        If Not excluded AndAlso TypeOf c Is DataGridView Then n = GetControlValue(l, DirectCast(c, DataGridView), excluded)
 
         'we'll try here to include all child controls, for all controls
         If n IsNot Nothing AndAlso c.Controls.Count > 0 Then
@@ -500,7 +501,7 @@ Module modControlProperties
                 Dim width As XmlNode = row.ChildNodes(1)
                 Dim index As XmlNode = row.ChildNodes(2)
                 Dim p As DataGridViewRow = c.Rows(c.Rows.Add)
-                p.Cells(0).Value = row.Name
+                p.Cells(0).Value = XmlConvert.DecodeName(row.Name)
                 p.Cells(1).Value = show.InnerText
                 p.Cells(2).Value = width.InnerText
             Next
