@@ -214,6 +214,9 @@ Public Class TwImageUtils
                     dest.Palette = pal
                 End If
             Catch ax As System.Exception
+                pm.Stop()
+                imgSource.Picture.UnlockBits()
+                imgSource.Dispose()
                 Return New TwImageProcessResult With {
                     .Status = ImageProcessResultEnum.ResultCannotAlocateMemory
                 }
@@ -253,6 +256,7 @@ Public Class TwImageUtils
             imgSource.Picture.UnlockBits()
             dest.UnlockBits()
             dest.SaveAs(newImageName)
+            dest.Dispose()
 
             Dim resultId As ObjectId = InsertWebMap(newImageName, True, True, New Point2d(minX, minY), New Point2d(minX, maxY), New Point2d(maxX, minY))
 
