@@ -201,6 +201,9 @@ Public Class gdalConverter
                 Return expectedOutFile
             End If
         Catch
+            If File.Exists(tmpFileName1) AndAlso Not File.Exists(expectedOutFile) Then
+                File.Move(tmpFileName1, expectedOutFile)
+            End If
             Return ""
         End Try
     End Function
