@@ -388,6 +388,14 @@ Public Class CoordCommandTests
         Assert.Equal("http://maps.yahoo.com/#lat=37.9755&lon=23.7348&zoom=16&mvt=s&trf=0", OpenedBy(AddressOf Commands.TwSetYMPoint, "Satellite", athens))
         Assert.Equal("http://www.wikimapia.org/#lat=37.9755&lon=23.7348&z=16&l=14&m=b", OpenedBy(AddressOf Commands.TwSetWMPoint, athens))
         Assert.Equal("http://gis.epoleodomia.gov.gr/v11/#/23.7348/37.9755/16", OpenedBy(AddressOf Commands.TwSetPoleoPoint, athens))
+        ' A comma-decimal culture, as the Greek one, still writes the numbers with a dot.
+        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("el-GR")
+        Try
+            Assert.Equal("http://maps.google.com/?q=37.9755,23.7348&t=m&z=16", OpenedBy(AddressOf Commands.TwSetGMPoint, "Map", athens))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
     End Sub
 
     <Fact>

@@ -1095,7 +1095,7 @@ Public Class TopoWebMaps
         ' GetFeatureInfo over a 1 × 1 unit box rendered as 5 × 5 pixels, queried at pixel (1, 1).
         ' This returns the features covering the picked point, up to 200, as GML written to a temp
         ' file.
-        wc.DownloadFile("http://www1.okxe.gr/geoserver/wms/?request=GetFeatureInfo&service=WMS&version=1.3&layers=okxeairph&styles=&srs=EPSG%3A2100&format=image%2Fpng&bbox=" & TheSourcePoint.X & "%2C" & TheSourcePoint.Y & "%2C" & TheSourcePoint.X + 1 & "%2C" & TheSourcePoint.Y + 1 & "&width=5&height=5&query_layers=okxeairph&info_format=application%2Fvnd.ogc.gml&feature_count=200&x=1&y=1&exceptions=application%2Fvnd.ogc.se_xml", tmpfile)
+        wc.DownloadFile("http://www1.okxe.gr/geoserver/wms/?request=GetFeatureInfo&service=WMS&version=1.3&layers=okxeairph&styles=&srs=EPSG%3A2100&format=image%2Fpng&bbox=" & TheSourcePoint.X.ToString(provider) & "%2C" & TheSourcePoint.Y.ToString(provider) & "%2C" & (TheSourcePoint.X + 1).ToString(provider) & "%2C" & (TheSourcePoint.Y + 1).ToString(provider) & "&width=5&height=5&query_layers=okxeairph&info_format=application%2Fvnd.ogc.gml&feature_count=200&x=1&y=1&exceptions=application%2Fvnd.ogc.se_xml", tmpfile)
 
         Dim theConvert As New TwKmlUtils.TwKmlUtils(2100)
 
@@ -1804,9 +1804,9 @@ Public Class TopoWebMaps
                 TypeLetter = "o"
         End Select
         If My.Settings.SetPin Then
-            OpenDocument("http://maps.bing.com/?cp=" & TheSourcePoint.Y & "~" & TheSourcePoint.X & "&lvl=" & MapZoom & "&style=" & TypeLetter & "&rtp=pos." & TheSourcePoint.Y & "_" & TheSourcePoint.X)
+            OpenDocument("http://maps.bing.com/?cp=" & TheSourcePoint.Y.ToString(provider) & "~" & TheSourcePoint.X.ToString(provider) & "&lvl=" & MapZoom & "&style=" & TypeLetter & "&rtp=pos." & TheSourcePoint.Y.ToString(provider) & "_" & TheSourcePoint.X.ToString(provider))
         Else
-            OpenDocument("http://maps.bing.com/?cp=" & TheSourcePoint.Y & "~" & TheSourcePoint.X & "&lvl=" & MapZoom & "&style=" & TypeLetter)
+            OpenDocument("http://maps.bing.com/?cp=" & TheSourcePoint.Y.ToString(provider) & "~" & TheSourcePoint.X.ToString(provider) & "&lvl=" & MapZoom & "&style=" & TypeLetter)
         End If
 
         My.Settings.Save()
@@ -1897,9 +1897,9 @@ Public Class TopoWebMaps
             End Select
             ' With SetPin, q= places a marker at the point; otherwise ll= only centers the map.
             If My.Settings.SetPin Then
-                OpenDocument("http://maps.google.com/?q=" & TheSourcePoint.Y & "," & TheSourcePoint.X & "&t=" & TypeLetter & "&z=" & MapZoom)
+                OpenDocument("http://maps.google.com/?q=" & TheSourcePoint.Y.ToString(provider) & "," & TheSourcePoint.X.ToString(provider) & "&t=" & TypeLetter & "&z=" & MapZoom)
             Else
-                OpenDocument("http://maps.google.com/?ll=" & TheSourcePoint.Y & "," & TheSourcePoint.X & "&t=" & TypeLetter & "&z=" & MapZoom)
+                OpenDocument("http://maps.google.com/?ll=" & TheSourcePoint.Y.ToString(provider) & "," & TheSourcePoint.X.ToString(provider) & "&t=" & TypeLetter & "&z=" & MapZoom)
             End If
             My.Settings.Save()
         End If
@@ -1947,7 +1947,7 @@ Public Class TopoWebMaps
         If MapZoom > 20 Then
             MapZoom = 20
         End If
-        OpenDocument("http://maps.yahoo.com/#lat=" & TheSourcePoint.Y & "&lon=" & TheSourcePoint.X & "&zoom=" & MapZoom & "&mvt=" & tp & "&trf=0")
+        OpenDocument("http://maps.yahoo.com/#lat=" & TheSourcePoint.Y.ToString(provider) & "&lon=" & TheSourcePoint.X.ToString(provider) & "&zoom=" & MapZoom & "&mvt=" & tp & "&trf=0")
         My.Settings.Save()
     End Sub
 
@@ -1978,7 +1978,7 @@ Public Class TopoWebMaps
         End While
 
         TheSourcePoint = TwConv.TransformTo(TheSourcePoint, TwEPSG, 4326)
-        OpenDocument("http://www.wikimapia.org/#lat=" & TheSourcePoint.Y & "&lon=" & TheSourcePoint.X & "&z=" & MapZoom & "&l=14&m=b")
+        OpenDocument("http://www.wikimapia.org/#lat=" & TheSourcePoint.Y.ToString(provider) & "&lon=" & TheSourcePoint.X.ToString(provider) & "&z=" & MapZoom & "&l=14&m=b")
 
     End Sub
 
@@ -2204,18 +2204,21 @@ Public Class TopoWebMaps
                 File.Move(SuccessFileName, savedlg.FileName)
             Else
                 Dim myimage As System.Drawing.Image = System.Drawing.Image.FromFile(SuccessFileName)
-                If fext = ".tif" Then
-                    File.Move(SuccessFileName, savedlg.FileName)
-                ElseIf fext = ".jpg" Then
-                    myimage.Save(savedlg.FileName, ImageFormat.Jpeg)
-                ElseIf fext = ".bmp" Then
-                    myimage.Save(savedlg.FileName, ImageFormat.Bmp)
-                ElseIf fext = ".png" Then
-                    myimage.Save(savedlg.FileName, ImageFormat.Png)
-                Else
-                    Throw New NotSupportedException("Image format not supported")
-                End If
-                myimage.Dispose()
+                Try
+                    If fext = ".tif" Then
+                        File.Move(SuccessFileName, savedlg.FileName)
+                    ElseIf fext = ".jpg" Then
+                        myimage.Save(savedlg.FileName, ImageFormat.Jpeg)
+                    ElseIf fext = ".bmp" Then
+                        myimage.Save(savedlg.FileName, ImageFormat.Bmp)
+                    ElseIf fext = ".png" Then
+                        myimage.Save(savedlg.FileName, ImageFormat.Png)
+                    Else
+                        Throw New NotSupportedException("Image format not supported")
+                    End If
+                Finally
+                    myimage.Dispose()
+                End Try
                 myimage = Nothing
             End If
 
