@@ -246,7 +246,7 @@ Friend Class TwDownloadGoogleMaps
         Dim wc As New System.Net.WebClient
         ' The centre is given as latitude (Y) then longitude (X). The size is 2.5 × 256 = 640
         ' pixels per side.
-        Dim StrUrl As String = "http://maps.google.com/maps/api/staticmap?center=" & pPoint.Y & "," & pPoint.X & "&zoom=" & ZoomScale & "&size=" & ImageTileWidth * TileWidth & "x" & ImageTileHeight * TileHeight & "&sensor=true&language=gr&format=jpg"
+        Dim StrUrl As String = "http://maps.google.com/maps/api/staticmap?center=" & pPoint.Y.ToString(Globalization.CultureInfo.InvariantCulture) & "," & pPoint.X.ToString(Globalization.CultureInfo.InvariantCulture) & "&zoom=" & ZoomScale & "&size=" & ImageTileWidth * TileWidth & "x" & ImageTileHeight * TileHeight & "&sensor=true&language=gr&format=jpg"
         Try
             ' With no proxy the request goes out directly, ignoring any system proxy.
             wc.Proxy = Nothing
