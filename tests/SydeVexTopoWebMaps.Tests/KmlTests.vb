@@ -92,4 +92,28 @@ Public Class KmlTests
         End Using
         LoadAndCheck(file)
     End Sub
+
+    <Fact>
+    Public Sub KmlRoundTripsUnderACommaDecimalCulture()
+        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("el-GR")
+        Try
+            Dim file As String = Path.Combine(Dir, "plan.kml")
+            SaveDrawing(file)
+            LoadAndCheck(file)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PlacemarksWithoutAStyleAreRead()
+        Dim file As String = Path.Combine(Dir, "plain.kml")
+        IO.File.WriteAllText(file, "<kml xmlns=""http://www.opengis.net/kml/2.2""><Document><Placemark><name>Σ1</name><Point><coordinates>23.7348,37.9755,0</coordinates></Point></Placemark>" &
+                             "<Placemark><LineString><coordinates>23.73,37.97 23.74,37.98 23.75,37.97</coordinates></LineString></Placemark></Document></kml>")
+        Call New TwKmlUtils.TwKmlUtils().kml2AcadObjects(file, HostApplicationServices.WorkingDatabase)
+        Dim back As List(Of Entity) = Entities()
+        Assert.Equal(3, Assert.Single(back.OfType(Of Polyline)).NumberOfVertices)
+        Assert.Single(back.Where(Function(e) TypeOf e Is DBText OrElse TypeOf e Is DBPoint))
+    End Sub
 End Class

@@ -106,7 +106,7 @@ Namespace TwKmlUtils
                             ekEnd = TwConv.TransformTo(ekStart, TwEPSG, fileEPSG)
                             pt = New Point3d(ekEnd.X, ekEnd.Y, pt.Z)
 
-                            strCoord += pt.X & "," & pt.Y & "," & pt.Z & " "
+                            strCoord += pt.X.ToString(CultureInfo.InvariantCulture) & "," & pt.Y.ToString(CultureInfo.InvariantCulture) & "," & pt.Z.ToString(CultureInfo.InvariantCulture) & " "
                         Next
                         ' This drops the trailing space after the last "x,y,z" tuple.
                         strCoord = strCoord.Remove(strCoord.Length - 1, 1)
@@ -127,7 +127,7 @@ Namespace TwKmlUtils
                         End If
                         ekEnd = TwConv.TransformTo(ekStart, TwEPSG, fileEPSG)
                         ' Height is written only with ReadZ; otherwise it is 0.
-                        strCoord = ekEnd.X & "," & ekEnd.Y & "," & IIf(ReadZ, ekStart.Z, 0)
+                        strCoord = ekEnd.X.ToString(CultureInfo.InvariantCulture) & "," & ekEnd.Y.ToString(CultureInfo.InvariantCulture) & "," & Convert.ToString(IIf(ReadZ, ekStart.Z, 0), CultureInfo.InvariantCulture)
                         kmlStyle.ShowPin = True
 
                         Select Case TypeName(obj)
@@ -213,6 +213,7 @@ Namespace TwKmlUtils
             End If
 
             Dim kmlstring As String = DataReader.ReadToEnd
+            DataReader.Close()
             ' The kml start tag carries the default namespace and the prefix declarations.
             ' Prefixes declared as xmlns:p are removed from element tags, and the kml start and
             ' end tags are cut out. Document then parses as an unqualified root, and plain names
@@ -252,7 +253,7 @@ Namespace TwKmlUtils
 
         Public Function GetGmlAirphotos(ByVal gmlFileName As String) As SortedList(Of String, Point3dCollection)
 
-            Dim strGml As String = New StreamReader(gmlFileName).ReadToEnd
+            Dim strGml As String = File.ReadAllText(gmlFileName)
 
             Dim gmlStart As Integer = strGml.IndexOf("<wfs:FeatureCollection")
             If gmlStart > 0 Then
@@ -305,7 +306,7 @@ Namespace TwKmlUtils
                                   XDocumentHelper.GetValue(Texts, "LineStyle/color", ""))
 
                     Dim LineWidth As String = XDocumentHelper.GetValue(Texts, "LineStyle/width", "")
-                    If LineWidth <> "" Then Style.LineWidth = LineWidth
+                    If LineWidth <> "" Then Style.LineWidth = Double.Parse(LineWidth, CultureInfo.InvariantCulture)
 
                     ' SortedList.Add throws on a duplicate id.
                     Styles.Add(Style.Id, Style)
@@ -333,7 +334,7 @@ Namespace TwKmlUtils
                 Style.PointColor = CurrentStyle.PointColor
 
 
-                Styles.Add(Style.Id, Style)
+                If Style.Id <> "" Then Styles.Add(Style.Id, Style)
 
             Next
 
@@ -384,7 +385,7 @@ Namespace TwKmlUtils
                                      XDocumentHelper.GetValue(child, "LineStyle/color", ""))
 
                                 Dim strLineWidth As String = XDocumentHelper.GetValue(child, "LineStyle/width", "")
-                                If strLineWidth <> "" Then Style.LineWidth = strLineWidth
+                                If strLineWidth <> "" Then Style.LineWidth = Double.Parse(strLineWidth, CultureInfo.InvariantCulture)
 
                                 CurrentStyle = Style
 
@@ -405,7 +406,7 @@ Namespace TwKmlUtils
                                 Style.LineColor = CurrentStyle.LineColor
                                 Style.PointColor = CurrentStyle.PointColor
 
-                                Styles.Add(Style.Id, Style)
+                                Styles(If(Style.Id, "")) = Style
 
                                 CurrentStyle = Style
 
@@ -425,8 +426,8 @@ Namespace TwKmlUtils
                             Call RecursiveGetKmlObjects(db, child, LineColor, LineWidth, PointColor, PolyColor, Nothing)
 
                         Case "MultiGeometry"
-                            ' Only direct geometry children of the MultiGeometry join the group.
-                            ' Placemark and other containers recurse with Nothing, and a nested
+                            ' The MultiGeometry's geometries, the rings of its polygons too, join
+                            ' the group. Placemark recurses with Nothing, and a nested
                             ' MultiGeometry gets its own group.
                             If GroupObjects = True Then
 
@@ -453,7 +454,7 @@ Namespace TwKmlUtils
 
                             Dim pt As String() = XDocumentHelper.GetValue(child, "coordinates", "").Split(",")
 
-                            ekStart.X = pt(0) : ekStart.Y = pt(1)
+                            ekStart.X = Double.Parse(pt(0), CultureInfo.InvariantCulture) : ekStart.Y = Double.Parse(pt(1), CultureInfo.InvariantCulture)
                             ' Import transforms the other way, from the file system to TwEPSG.
                             ekEnd = TwConv.TransformTo(ekStart, fileEPSG, TwEPSG)
 
@@ -469,7 +470,7 @@ Namespace TwKmlUtils
                             Else
                                 Point = New DBPoint(New Point3d(ekEnd.X, ekEnd.Y, 0))
                             End If
-                            Point.Color = CurrentStyle.PointColor
+                            If Not CurrentStyle Is Nothing Then Point.Color = CurrentStyle.PointColor
 
                             btr.AppendEntity(Point)
                             Tr.AddNewlyCreatedDBObject(Point, True)
@@ -492,7 +493,7 @@ Namespace TwKmlUtils
                                 Dim pt As String() = coord(i).Split(",")
 
                                 If pt.Count >= 2 Then
-                                    ekStart.X = pt(0) : ekStart.Y = pt(1)
+                                    ekStart.X = Double.Parse(pt(0), CultureInfo.InvariantCulture) : ekStart.Y = Double.Parse(pt(1), CultureInfo.InvariantCulture)
                                     ekEnd = TwConv.TransformTo(ekStart, fileEPSG, TwEPSG)
 
                                     Dim ptPoint As Point3d
@@ -502,8 +503,8 @@ Namespace TwKmlUtils
                                         ' With ReadZ off the height becomes 0, so isZflg stays
                                         ' false and the result is a 2D polyline.
                                         If ReadZ = False Then pt(2) = 0
-                                        ptPoint = New Point3d(ekEnd.X, ekEnd.Y, pt(2))
-                                        If CDbl(pt(2)) <> 0 Then isZflg = True
+                                        ptPoint = New Point3d(ekEnd.X, ekEnd.Y, Double.Parse(pt(2), CultureInfo.InvariantCulture))
+                                        If Double.Parse(pt(2), CultureInfo.InvariantCulture) <> 0 Then isZflg = True
                                     End If
 
                                     ptCol.Add(ptPoint)
@@ -531,13 +532,15 @@ Namespace TwKmlUtils
                                 Poly = New Line(ptCol.Item(0), ptCol.Item(1))
                             End If
 
-                            Poly.Color = CurrentStyle.LineColor
+                            If Not CurrentStyle Is Nothing Then Poly.Color = CurrentStyle.LineColor
 
                             btr.AppendEntity(Poly)
-                            If WeightVsWidth Then
-                                Poly.LineWeight = CurrentStyle.LineWeight
-                            Else
-                                TryCast(Poly, Polyline).ConstantWidth = CurrentStyle.LineWidth
+                            If Not CurrentStyle Is Nothing Then
+                                If WeightVsWidth Then
+                                    Poly.LineWeight = CurrentStyle.LineWeight
+                                ElseIf TypeOf Poly Is Polyline Then
+                                    TryCast(Poly, Polyline).ConstantWidth = CurrentStyle.LineWidth
+                                End If
                             End If
                             Tr.AddNewlyCreatedDBObject(Poly, True)
 
@@ -554,7 +557,7 @@ Namespace TwKmlUtils
                                 Dim pt As String() = coord(i).Split(",")
 
                                 If pt.Count >= 2 Then
-                                    ekStart.X = pt(0) : ekStart.Y = pt(1)
+                                    ekStart.X = Double.Parse(pt(0), CultureInfo.InvariantCulture) : ekStart.Y = Double.Parse(pt(1), CultureInfo.InvariantCulture)
                                     ekEnd = TwConv.TransformTo(ekStart, fileEPSG, TwEPSG)
 
                                     Dim ptPoint As Point3d
@@ -562,8 +565,8 @@ Namespace TwKmlUtils
                                         ptPoint = New Point3d(ekEnd.X, ekEnd.Y, 0)
                                     Else
                                         If ReadZ = False Then pt(2) = 0
-                                        ptPoint = New Point3d(ekEnd.X, ekEnd.Y, pt(2))
-                                        If CDbl(pt(2)) <> 0 Then isZflg = True
+                                        ptPoint = New Point3d(ekEnd.X, ekEnd.Y, Double.Parse(pt(2), CultureInfo.InvariantCulture))
+                                        If Double.Parse(pt(2), CultureInfo.InvariantCulture) <> 0 Then isZflg = True
                                     End If
 
                                     ptCol.Add(ptPoint)
@@ -595,7 +598,7 @@ Namespace TwKmlUtils
 
                                 If WeightVsWidth Then
                                     Poly.LineWeight = CurrentStyle.LineWeight
-                                Else
+                                ElseIf TypeOf Poly Is Polyline Then
                                     TryCast(Poly, Polyline).ConstantWidth = CurrentStyle.LineWidth
                                 End If
 
@@ -608,7 +611,7 @@ Namespace TwKmlUtils
                             End If
 
                         Case Else
-                            Call RecursiveGetKmlObjects(db, child, LineColor, LineWidth, PointColor, PolyColor, Nothing)
+                            Call RecursiveGetKmlObjects(db, child, LineColor, LineWidth, PointColor, PolyColor, Group)
 
 
                     End Select
@@ -658,7 +661,7 @@ Namespace TwKmlUtils
                                         Dim pt As String() = coord(i).Split(",")
 
                                         If pt.Count >= 2 Then
-                                            ekStart.X = pt(0) : ekStart.Y = pt(1)
+                                            ekStart.X = Double.Parse(pt(0), CultureInfo.InvariantCulture) : ekStart.Y = Double.Parse(pt(1), CultureInfo.InvariantCulture)
                                             ekEnd = TwConv.TransformTo(ekStart, fileEPSG, TwEPSG)
 
                                             Dim ptPoint As Point3d
@@ -666,8 +669,8 @@ Namespace TwKmlUtils
                                                 ptPoint = New Point3d(ekEnd.X, ekEnd.Y, 0)
                                             Else
                                                 If ReadZ = False Then pt(2) = 0
-                                                ptPoint = New Point3d(ekEnd.X, ekEnd.Y, pt(2))
-                                                If CDbl(pt(2)) <> 0 Then
+                                                ptPoint = New Point3d(ekEnd.X, ekEnd.Y, Double.Parse(pt(2), CultureInfo.InvariantCulture))
+                                                If Double.Parse(pt(2), CultureInfo.InvariantCulture) <> 0 Then
 
                                                 End If
                                             End If
