@@ -329,7 +329,7 @@ Namespace TwKmlUtils
                                                 p(2) = 0
                                             End If
                                             P3D = New Point3d(CoorPt.X, CoorPt.Y, Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture))
-                                            If Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture) <> 0 Then Z = True
+                                            If P3D.Z <> 0 Then Z = True
                                         End If
                                         p3dc.Add(P3D)
 
@@ -381,7 +381,7 @@ Namespace TwKmlUtils
                                                 p(2) = 0
                                             End If
                                             P3D = New Point3d(CoorPt.X, CoorPt.Y, Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture))
-                                            If Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture) <> 0 Then Z = True
+                                            If P3D.Z <> 0 Then Z = True
                                         End If
                                         p3dc.Add(P3D)
 
@@ -449,7 +449,7 @@ Namespace TwKmlUtils
                                                     p(2) = 0
                                                 End If
                                                 P3D = New Point3d(CoorPt.X, CoorPt.Y, Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture))
-                                                If Double.Parse(p(2), System.Globalization.CultureInfo.InvariantCulture) <> 0 Then Z = True
+                                                If P3D.Z <> 0 Then Z = True
                                             End If
                                             p3dc.Add(P3D)
 

@@ -504,7 +504,7 @@ Namespace TwKmlUtils
                                         ' false and the result is a 2D polyline.
                                         If ReadZ = False Then pt(2) = 0
                                         ptPoint = New Point3d(ekEnd.X, ekEnd.Y, Double.Parse(pt(2), CultureInfo.InvariantCulture))
-                                        If Double.Parse(pt(2), CultureInfo.InvariantCulture) <> 0 Then isZflg = True
+                                        If ptPoint.Z <> 0 Then isZflg = True
                                     End If
 
                                     ptCol.Add(ptPoint)
@@ -566,7 +566,7 @@ Namespace TwKmlUtils
                                     Else
                                         If ReadZ = False Then pt(2) = 0
                                         ptPoint = New Point3d(ekEnd.X, ekEnd.Y, Double.Parse(pt(2), CultureInfo.InvariantCulture))
-                                        If Double.Parse(pt(2), CultureInfo.InvariantCulture) <> 0 Then isZflg = True
+                                        If ptPoint.Z <> 0 Then isZflg = True
                                     End If
 
                                     ptCol.Add(ptPoint)
@@ -670,7 +670,7 @@ Namespace TwKmlUtils
                                             Else
                                                 If ReadZ = False Then pt(2) = 0
                                                 ptPoint = New Point3d(ekEnd.X, ekEnd.Y, Double.Parse(pt(2), CultureInfo.InvariantCulture))
-                                                If Double.Parse(pt(2), CultureInfo.InvariantCulture) <> 0 Then
+                                                If ptPoint.Z <> 0 Then
 
                                                 End If
                                             End If
