@@ -350,9 +350,9 @@ Namespace TwKmlUtils
                                 Else
                                     myPoly = New Line(p3dc(0), p3dc(1))
                                 End If
-                                If CurrentStyle IsNot Nothing Then myPoly.Color = CurrentStyle.LineColor
                                 btr.AppendEntity(myPoly)
                                 If CurrentStyle IsNot Nothing Then
+                                    myPoly.Color = CurrentStyle.LineColor
                                     If WeightVsWidth Then
                                         myPoly.LineWeight = CurrentStyle.LineWeight
                                     ElseIf TypeOf myPoly Is Polyline Then

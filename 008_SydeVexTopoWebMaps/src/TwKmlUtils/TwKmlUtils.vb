@@ -532,10 +532,9 @@ Namespace TwKmlUtils
                                 Poly = New Line(ptCol.Item(0), ptCol.Item(1))
                             End If
 
-                            If Not CurrentStyle Is Nothing Then Poly.Color = CurrentStyle.LineColor
-
                             btr.AppendEntity(Poly)
                             If Not CurrentStyle Is Nothing Then
+                                Poly.Color = CurrentStyle.LineColor
                                 If WeightVsWidth Then
                                     Poly.LineWeight = CurrentStyle.LineWeight
                                 ElseIf TypeOf Poly Is Polyline Then
