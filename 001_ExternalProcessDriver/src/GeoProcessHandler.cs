@@ -6,12 +6,13 @@ using System.IO.MemoryMappedFiles;
 namespace ExternalProcessDriver
 {
     /// <summary>
-    /// Runs the external executable and waits for it; disposing kills every process with the same
-    /// name.
+    /// Runs the external executable and waits for it; disposing kills the process it started, if
+    /// that still runs.
     /// </summary>
     internal class GeoProcessHandler: IDisposable
     {
         private readonly string _filename;
+        private int _processId = -1;
 
         /// <summary>
         /// Initializes a new instance of the <see cref="GeoProcessHandler" /> class.
@@ -30,11 +31,11 @@ namespace ExternalProcessDriver
         /// </summary>
         public void Dispose()
         {
-            //Kill all other running instances of this driver
+            //Kill the instance of this driver that this handler started, not another job's
             var processName = Path.GetFileNameWithoutExtension(_filename);
             foreach (var p in Process.GetProcessesByName(processName))
             {
-                p.Kill();
+                if (p.Id == _processId) p.Kill();
             }
         }
 
@@ -45,11 +46,12 @@ namespace ExternalProcessDriver
         {
             if(inputMMFilename == null) return false;
 
-            // Kills any earlier instances before starting, so only one copy runs at a time.
+            // Kills an instance that this handler started earlier; other jobs' instances run on.
             Dispose();
             using (var process = CreateProcess(inputMMFilename))
             {
                 process.Start();
+                _processId = process.Id;
                 // Waits with no timeout; a hung external process blocks the caller forever. Exit
                 // code is ignored.
                 process.WaitForExit();

@@ -1,4 +1,5 @@
 using System;
+using System.Diagnostics;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.Globalization;
@@ -44,8 +45,16 @@ public class MergeTests : IDisposable
     public void TwoImagesSideBySideMergeIntoOneWithItsWorldFile()
     {
         var config = Request(GeoTiff("west", Color.Red, 1000, 2010), GeoTiff("east", Color.Blue, 1020, 2010));
-
-        var result = _communicator.TransmitToProcess<string>(config);
+        // Another job's driver process, running when this merge starts, runs on.
+        var other = Path.Combine(_dir, "GdalExternal");
+        File.Copy("/bin/sleep", other);
+        string result;
+        using (var running = Process.Start(other, "60"))
+        {
+            result = _communicator.TransmitToProcess<string>(config);
+            Assert.False(running.HasExited);
+            running.Kill();
+        }
 
         Assert.Equal(config.OutputFile, result);
         var world = File.ReadAllLines(Path.ChangeExtension(result, "tfw"));
