@@ -509,10 +509,10 @@ Public Class DwgToGeom
     Public Property ArcApproximationTolerance As Double = 0.05
 
     ''' <summary>
-    ''' Must be at least 2, or the step division below divides by zero. With the default of 2, any
-    ''' arc longer than one step collapses to a single chord.
+    ''' Must be at least 2, or the step division below divides by zero. An arc needing more steps
+    ''' than this is drawn with this many vertices.
     ''' </summary>
-    Public Property ArcMaxVertices As Int32 = 2
+    Public Property ArcMaxVertices As Int32 = 100
     ''' <summary>
     ''' Gets approximated curve lines.
     ''' </summary>
@@ -563,8 +563,8 @@ Public Class DwgToGeom
         arc.EndAngle,
         arc.EndAngle + 2 * Math.PI)
         Dim coords As New List(Of Coordinate)
-        ' Example: a sweep of π/2 with p = 0.635 gives a ratio of 2.47 > 2, so num = 2. A ratio of
-        ' 1.5 gives Ceiling(1.5) + 1 = 3, so the count can reach ArcMaxVertices + 1.
+        ' Example: a sweep of π/2 with p = 0.635 gives a ratio of 2.47, so num = Ceiling(2.47) + 1
+        ' = 4. A ratio just under ArcMaxVertices gives a count of ArcMaxVertices + 1.
         Dim num As Integer = If(
             ((endAngle - arc.StartAngle) / p > ArcMaxVertices),
             ArcMaxVertices,

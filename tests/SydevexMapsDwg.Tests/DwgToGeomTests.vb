@@ -82,9 +82,13 @@ Public Class DwgToGeomTests
     End Sub
 
     <Fact>
-    Public Sub DefaultArcApproximationIsAChord()
+    Public Sub DefaultArcApproximationKeepsToItsTolerance()
+        ' A quarter circle of radius 10 within 0.05 takes steps of at most 2·Acos(0.995) ≈ 0.2 rad:
+        ' 8 steps, whose chords lie 0.048 inside the arc.
         Dim arc = (New DwgToGeom).GetGeometry(Read(Add(New Arc(New Point3d(0, 0, 0), 10, 0, Math.PI / 2))))
-        Assert.Equal("10,0 0,10", XYs(arc))
+        Assert.Equal(9, arc.NumPoints)
+        Assert.Equal("10,0", XY(arc.Coordinates(0)))
+        Assert.Equal("0,10", XY(arc.Coordinates(8)))
     End Sub
 
     <Fact>
