@@ -675,6 +675,11 @@ Partial Public Class SimpleValueGrid
     ' Next locate the grid corners
 
     Dim legit = Me.Get4NearestNeighbors(x, y)
+    ' At the grid border the clamped corners can coincide and leave no triangle, so the point is
+    ' interpolated along the remaining row or column, or taken from the one cell.
+    If legit.Select(Function(n) n.Row).Distinct.Count = 1 OrElse legit.Select(Function(n) n.Column).Distinct.Count = 1 Then
+      Return Me.BilinearInterpolation(x, y)
+    End If
     ' p1 is (minR, minC), p2 is (minR, maxC), p3 is (maxR, maxC) and p4 is (maxR, minC). With
     ' row 0 at the bottom, these are the SW, SE, NE and NW corners. All four cells must hold
     ' values, since .Value throws on an empty cell.

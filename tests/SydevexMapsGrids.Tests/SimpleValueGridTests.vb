@@ -96,16 +96,19 @@ Public Class SimpleValueGridTests
     Assert.True(Math.Abs(cubic - exact) < Math.Abs(linear - exact))
   End Sub
 
-  <Fact>
-  Public Sub BilinearGivesAValueWhereTheBoxShrinksToOneRowOrColumn()
+  <Theory>
+  <InlineData(InterpolationMethod.Bilinear)>
+  <InlineData(InterpolationMethod.TriangularLLUR)>
+  <InlineData(InterpolationMethod.TriangularULLR)>
+  Public Sub LinearMethodsGiveAValueWhereTheBoxShrinksToOneRowOrColumn(method As InterpolationMethod)
     Dim g = Plane(5, 5)
     ' Outer half-cell on the left: both neighbours clamp into column 0.
-    Assert.Equal(2 * 5 + 3 * 22.0, g.GetValue(2, 22, InterpolationMethod.Bilinear).Value, 6)
+    Assert.Equal(2 * 5 + 3 * 22.0, g.GetValue(2, 22, method).Value, 6)
     ' Bottom-left corner: all four clamp into one cell.
-    Assert.Equal(2 * 5 + 3 * 5.0, g.GetValue(1, 1, InterpolationMethod.Bilinear).Value, 6)
+    Assert.Equal(2 * 5 + 3 * 5.0, g.GetValue(1, 1, method).Value, 6)
     ' A grid one row high blends along the row only.
     Dim row = Plane(5, 1)
-    Assert.Equal(2 * 18 + 3 * 5.0, row.GetValue(18, 4, InterpolationMethod.Bilinear).Value, 6)
+    Assert.Equal(2 * 18 + 3 * 5.0, row.GetValue(18, 4, method).Value, 6)
   End Sub
 
   <Fact>
