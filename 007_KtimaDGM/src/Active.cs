@@ -191,12 +191,11 @@ namespace KtimaDGM
                 {
                     if (!IsLockedLayer(id))
                     {
-                        DBObject obj = tr.GetObject(id, OpenMode.ForWrite);
+                        DBObject obj = tr.GetObject(id, OpenMode.ForRead);
                         if (obj != null)
                         {
                             countErase++;
-                            // The object is already open for write, so this upgrade has no further
-                            // effect.
+                            // Opened for read, the object is upgraded to write here to be erased.
                             obj.UpgradeOpen();
                             obj.Erase();
                         }
@@ -214,8 +213,8 @@ namespace KtimaDGM
         }
 
         /// <summary>
-        /// Returns (xrefs found, 0); the second value is never counted here. Every block definition
-        /// that is an xref is bound in one call.
+        /// Returns (xrefs bound, 0); the second value is never counted here. Every resolved xref is
+        /// bound in one call; an unloaded or unresolved one can't be bound and is left.
         /// </summary>
         public static (int, int) BindAllXrefs()
         {
@@ -228,7 +227,7 @@ namespace KtimaDGM
 
                 foreach (ObjectId btrId in Database.BlockTableId.GetObject(OpenMode.ForRead) as BlockTable)
                 {
-                    if ((btrId.GetObject(OpenMode.ForRead) as BlockTableRecord).XrefStatus != XrefStatus.NotAnXref)
+                    if ((btrId.GetObject(OpenMode.ForRead) as BlockTableRecord).XrefStatus == XrefStatus.Resolved)
                     {
                         ids.Add(btrId);
                         countBind++;
