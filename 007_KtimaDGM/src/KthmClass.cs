@@ -319,14 +319,14 @@ namespace KtimaDGM
                         if ((!q.Equals("DGM_PROP_FINAL,PST_KAEK") && (!q.Equals("AREA_A,AREA_A-labels") && (!q.Equals("AREA_D,AREA_D-labels") && (!q.Contains("BOUND_IMPL,BOUND_UNIMPL"))))))
                         {
                             //intersections
-                            foreach (IGeometry geom in geoms.Where(x => x.OgcGeometryType == OgcGeometryType.Polygon || x.OgcGeometryType == OgcGeometryType.MultiPolygon))
+                            foreach (IGeometry geom in geoms.Where(x => x.OgcGeometryType == OgcGeometryType.Polygon || x.OgcGeometryType == OgcGeometryType.MultiPolygon || x.UserData is ObjectId))
                             {
 
                                 foreach (IGeometry geom1 in geoms)
                                 {
-                                    if (geom1 != geom)
+                                    if (!ReferenceEquals(geom1, geom))
                                     {
-                                        if (geom1.OgcGeometryType == OgcGeometryType.LineString)
+                                        if (geom1.OgcGeometryType == OgcGeometryType.LineString && geom.OgcGeometryType != OgcGeometryType.Point)
                                         {
 
                                             IGeometry inter = geom.Intersection(geom1);
@@ -437,7 +437,7 @@ namespace KtimaDGM
                                             // Points fall in this branch, which catches labels
                                             // that share a location. They fail only when both
                                             // label strings match. No marker is drawn for them.
-                                            if (!inter.Buffer(-nTolDist / 10).IsEmpty && inter.OgcGeometryType == OgcGeometryType.Point)
+                                            if (!inter.IsEmpty && inter.OgcGeometryType == OgcGeometryType.Point && geom1.UserData is ObjectId)
                                             {
                                                 //create text
                                                 var oid = (ObjectId)geom.UserData;

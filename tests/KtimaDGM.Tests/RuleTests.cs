@@ -46,6 +46,10 @@ namespace KtimaDGM.Tests
             Assert.Equal(new[] { 1200.0, 100 }, rule.Geometries.Select(g => g.Area));
             Assert.Equal("Κ1", rule.createText(Assert.Single(rule.TxtGeometries)));
             Assert.Single(OnLayer<DBText>("BLD"));
+
+            // A second label with the same text at the same place fails the rule.
+            Add(Text(5, 5, "Κ1"), "BLD");
+            Assert.False(KthmClass.Create(new[] { "BLD" }.ToList(), KthmClass.PolylineAcceptEnum.AcceptOnlyClosedPolyline, true, false, false, false).IsOk);
         }
 
         [Fact]
