@@ -12,7 +12,7 @@ Public Class TwPolynomialTransform
     Private Dx, DDx As Double
     Private Dy, DDy As Double
     Private X As DotNetMatrix.GeneralMatrix
-    Private M As Byte
+    Private M As Integer
     Private XA As Array
     Private MyEPSGOrFx As String
     Private PolynomialTranformBack As TwPolynomialTransform
@@ -129,7 +129,7 @@ Public Class TwPolynomialTransform
         End If
         ' M counts the unknowns for X and Y together: grade 1 gives 6 and grade 2 gives 12. The X
         ' coefficients use indices 0 to M/2-1 and the Y coefficients the rest.
-        Me.M = CByte((Me.MyGrade + 1) * (Me.MyGrade + 2))
+        Me.M = (Me.MyGrade + 1) * (Me.MyGrade + 2)
         n = Me.SourcePoints.Length
         If 2 * n - M < 0 Then
             Stop
@@ -253,7 +253,7 @@ Public Class TwPolynomialTransform
             End Try
         End If
         Dim pout(2) As Double
-        Dim Ic As Byte = 0
+        Dim Ic As Integer = 0
         p(0) = p(0) + Me.Dx - Me.DDx
         p(1) = p(1) + Me.Dy - Me.DDy
         ' Same term order as Solve.

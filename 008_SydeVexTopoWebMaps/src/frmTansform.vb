@@ -9,8 +9,9 @@ Public Class frmTansform
     Public m_tpl As TwPolynomialTransform
 
     Private Sub dgvCoords_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvCoords.CellClick
-        ' Columns 2 and 5 are the "..." button columns that start a point pick in the drawing.
-        If e.ColumnIndex = 2 Or e.ColumnIndex = 5 Then
+        ' Columns 2 and 5 are the "..." button columns that start a point pick in the drawing; a
+        ' click on their header (row -1) picks nothing.
+        If (e.ColumnIndex = 2 Or e.ColumnIndex = 5) And e.RowIndex >= 0 Then
             Dim ed As Autodesk.AutoCAD.EditorInput.Editor = Application.DocumentManager.MdiActiveDocument.Editor
             ' The form is hidden so the user can pick in the drawing; it is shown again after
             ' Solve.

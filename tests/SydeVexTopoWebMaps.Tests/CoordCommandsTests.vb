@@ -124,6 +124,12 @@ Public Class PolynomialFitTests
         Dim same = {New TwPoint(5, 5), New TwPoint(5, 5), New TwPoint(5, 5)}
         Dim ex = Assert.Throws(Of Exception)(Sub() Call New TwPolynomialTransform(same, same, "2100").Solve())
         Assert.Contains("μηδενική ορίζουσα", ex.Message)
+        ' 136 points carry grade 15, whose 272 unknowns are more than a byte holds.
+        Dim many = Enumerable.Range(0, 136).Select(Function(k) New TwPoint(k Mod 17 * 0.1, k \ 17 * 0.1)).ToArray()
+        fit = New TwPolynomialTransform(many, many.Select(AddressOf Affine).ToArray(), "2100")
+        fit.Solve()
+        Assert.True(fit.IsSolved)
+        Assert.Equal(15L, fit.Grade)
     End Sub
 
     <Fact>
@@ -542,6 +548,8 @@ Public Class CoordDialogCommandTests
                 For Each p In {New TwPoint(476000, 4202000), New TwPoint(476200, 4202000), New TwPoint(476200, 4202200), New TwPoint(476000, 4202200)}
                     Ctl(Of DataGridView)(f, "dgvCoords").Rows.Add(p.X, p.Y, Nothing, fit(p).X, fit(p).Y, Nothing, Nothing, Nothing, True)
                 Next
+                ' A click on a pick column's header starts no pick.
+                GetType(frmTansform).GetMethod("dgvCoords_CellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, New DataGridViewCellEventArgs(2, -1)})
                 f.Solve()
                 f.DialogResult = DialogResult.OK
             End Sub, AddressOf Commands.TwRubberSheet, "all")
