@@ -181,12 +181,15 @@ Class TwDownloadFTP
 
         Dim request As FtpWebRequest = WebRequest.Create(ftpSource & ":" & ftpPort & CurFl)
         request.Method = WebRequestMethods.Ftp.ListDirectoryDetails
-        request.Credentials = New NetworkCredential("guest", "guest")
+        request.Credentials = New NetworkCredential(ftpUserName, ftpPassword)
 
         Dim response As FtpWebResponse = request.GetResponse()
         Dim responseStream = response.GetResponseStream()
         Dim reader As New StreamReader(responseStream)
         Dim res = reader.ReadToEnd
+        ' The listing is read whole, so the connection is closed before any return or descent.
+        reader.Close()
+        response.Close()
         ' Trim drops the LF left after splitting on CR. The last space-separated token is taken as
         ' the entry name.
         Dim dirListing = res.Split(vbCr)
@@ -218,9 +221,6 @@ Class TwDownloadFTP
             End If
 
         Next
-
-        reader.Close()
-        response.Close()
 
     End Function
 
