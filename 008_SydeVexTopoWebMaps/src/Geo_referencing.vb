@@ -50,8 +50,8 @@ Friend Class TwDownloadBingMaps
         oRead.Close()
 
 
-        m_HTML = m_HTML.Replace("{lat}", pPoint.Y)
-        m_HTML = m_HTML.Replace("{lon}", pPoint.X)
+        m_HTML = m_HTML.Replace("{lat}", pPoint.Y.ToString(Globalization.CultureInfo.InvariantCulture))
+        m_HTML = m_HTML.Replace("{lon}", pPoint.X.ToString(Globalization.CultureInfo.InvariantCulture))
         m_HTML = m_HTML.Replace("{zoom}", ZoomScale)
         m_HTML = m_HTML.Replace("{width}", ImageTileWidth * TileWidth)
         m_HTML = m_HTML.Replace("{height}", ImageTileHeight * TileHeight)
@@ -106,7 +106,7 @@ Friend Class TwDownloadBingMaps
         bitmap.Dispose()
         g.Dispose()
 
-        Dim f As New System.IO.FileStream(ImageFileName, System.IO.FileMode.OpenOrCreate)
+        Dim f As New System.IO.FileStream(ImageFileName, System.IO.FileMode.Create)
         f.Write(m_streamJPG.ToArray(), 0, m_streamJPG.ToArray.Count)
         f.Close()
         f.Dispose()
