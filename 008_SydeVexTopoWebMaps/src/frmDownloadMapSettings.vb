@@ -204,12 +204,14 @@ Public Class frmDownloadMapSettings
             For Each s In ss.Split(vbCrLf)
                 If s.Trim() <> "" Then
                     ' Only lines with exactly 2 fields (name;url) or 5 fields (with credentials)
-                    ' go into the dictionary. A duplicate name makes Add throw.
+                    ' go into the dictionary and the list. A duplicate name makes Add throw.
                     Dim t As String() = s.Split(";")
                     If t.Count = 2 Then
                         WMSServersList.Add(t(0).Trim(), New MyWmsLayer(t(0).Trim(), t(1).Trim()))
                     ElseIf t.Count = 5 Then
                         WMSServersList.Add(t(0).Trim(), New MyWmsLayer(t(0).Trim(), t(1).Trim(), t(2).Trim(), t(3).Trim(), t(4).Trim()))
+                    Else
+                        Continue For
                     End If
                     cmbWMS.Items.Add(t(0).Trim())
                 End If

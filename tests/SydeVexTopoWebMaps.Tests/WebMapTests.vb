@@ -205,13 +205,15 @@ Public Class WebMapTests
 
     <Fact>
     Public Sub CapabilitiesFillTheLayerTreeAndOnlyXyzNeedsItsRow()
-        File.WriteAllText(GetCDir() & "\wmslist.txt", "EKXA; http://gis.ktimanet.gr/wms/wmsopen/wmsserver.aspx" & vbCrLf & "Secure;http://wms.example.com/secure/wms?;surveyor;secret;" & vbCrLf)
+        File.WriteAllText(GetCDir() & "\wmslist.txt", "EKXA; http://gis.ktimanet.gr/wms/wmsopen/wmsserver.aspx" & vbCrLf & "Secure;http://wms.example.com/secure/wms?;surveyor;secret;" & vbCrLf & "Broken;http://wms.example.com/broken;surveyor" & vbCrLf)
         Dim xyz As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "TopoWebMaps", "templateTilesFolder.txt")
         Directory.CreateDirectory(Path.GetDirectoryName(xyz))
         File.WriteAllText(xyz, "")
         Global.SydeVex.TopoWebMaps.My.MySettings.Default.cWmsService = ""
         Using frm As New frmDownloadMapSettings
             frm.Show()
+            ' A line of neither 2 nor 5 fields is left out of the list as well as the dictionary.
+            Assert.Equal({"EKXA", "Secure"}, frm.cmbWMS.Items.Cast(Of String))
             Dim root As TreeNode = Assert.Single(frm.trvWMSLayers.Nodes.Cast(Of TreeNode))
             Assert.Equal("ΕΚΧΑ", root.Text)
             Assert.Equal({"Ορθοφωτογραφίες ΕΚΧΑ", "Όρια γεωτεμαχίων"}, root.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
